@@ -1,0 +1,6 @@
+Partial Public Class FasterProperties
+    Inherits System.Windows.Window
+#Region "console"
+
+#End Region
+End Class

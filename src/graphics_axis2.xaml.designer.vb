@@ -1,0 +1,103 @@
+'''<summary>
+'''graphics_Axis2
+'''</summary>
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>  _
+Partial Public Class graphics_Axis2
+    Inherits System.Windows.Window
+    Implements System.Windows.Markup.IComponentConnector
+    
+    
+    #ExternalSource("..\..\..\packages\graphics\graphics_axis2.xaml",10)
+    <System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1823:AvoidUnusedPrivateFields")>  _
+    Friend WithEvents txt_x As FasterR.myTextBox
+    
+    #End ExternalSource
+    
+    
+    #ExternalSource("..\..\..\packages\graphics\graphics_axis2.xaml",22)
+    <System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1823:AvoidUnusedPrivateFields")>  _
+    Friend WithEvents txt_at As FasterR.myTextBox
+    
+    #End ExternalSource
+    
+    
+    #ExternalSource("..\..\..\packages\graphics\graphics_axis2.xaml",34)
+    <System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1823:AvoidUnusedPrivateFields")>  _
+    Friend WithEvents cb_side As System.Windows.Controls.ComboBox
+    
+    #End ExternalSource
+    
+    
+    #ExternalSource("..\..\..\packages\graphics\graphics_axis2.xaml",48)
+    <System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1823:AvoidUnusedPrivateFields")>  _
+    Friend WithEvents txt_labels As FasterR.myTextBox
+    
+    #End ExternalSource
+    
+    
+    #ExternalSource("..\..\..\packages\graphics\graphics_axis2.xaml",59)
+    <System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1823:AvoidUnusedPrivateFields")>  _
+    Friend WithEvents Button2 As System.Windows.Controls.Button
+    
+    #End ExternalSource
+    
+    
+    #ExternalSource("..\..\..\packages\graphics\graphics_axis2.xaml",60)
+    <System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1823:AvoidUnusedPrivateFields")>  _
+    Friend WithEvents Button1 As System.Windows.Controls.Button
+    
+    #End ExternalSource
+    
+    Private _contentLoaded As Boolean
+    
+    '''<summary>
+    '''InitializeComponent
+    '''</summary>
+    <System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+     System.CodeDom.Compiler.GeneratedCodeAttribute("PresentationBuildTasks", "4.0.0.0")>  _
+    Public Sub InitializeComponent() Implements System.Windows.Markup.IComponentConnector.InitializeComponent
+        If _contentLoaded Then
+            Return
+        End If
+        _contentLoaded = true
+        Dim resourceLocater As System.Uri = New System.Uri("/FasterR;component/packages/graphics/graphics_axis2.xaml", System.UriKind.Relative)
+        
+        #ExternalSource("..\..\..\packages\graphics\graphics_axis2.xaml",1)
+        System.Windows.Application.LoadComponent(Me, resourceLocater)
+        
+        #End ExternalSource
+    End Sub
+    
+    <System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+     System.CodeDom.Compiler.GeneratedCodeAttribute("PresentationBuildTasks", "4.0.0.0"),  _
+     System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Design", "CA1033:InterfaceMethodsShouldBeCallableByChildTypes"),  _
+     System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Maintainability", "CA1502:AvoidExcessiveComplexity"),  _
+     System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1800:DoNotCastUnnecessarily")>  _
+    Private Sub System_Windows_Markup_IComponentConnector_Connect(ByVal connectionId As Integer, ByVal target As Object) Implements System.Windows.Markup.IComponentConnector.Connect
+        If (connectionId = 1) Then
+            Me.txt_x = CType(target,FasterR.myTextBox)
+            Return
+        End If
+        If (connectionId = 2) Then
+            Me.txt_at = CType(target,FasterR.myTextBox)
+            Return
+        End If
+        If (connectionId = 3) Then
+            Me.cb_side = CType(target,System.Windows.Controls.ComboBox)
+            Return
+        End If
+        If (connectionId = 4) Then
+            Me.txt_labels = CType(target,FasterR.myTextBox)
+            Return
+        End If
+        If (connectionId = 5) Then
+            Me.Button2 = CType(target,System.Windows.Controls.Button)
+            Return
+        End If
+        If (connectionId = 6) Then
+            Me.Button1 = CType(target,System.Windows.Controls.Button)
+            Return
+        End If
+        Me._contentLoaded = true
+    End Sub
+End Class

@@ -1,0 +1,2 @@
+Partial Public Class lattice_panel_wireframe
+End Class
