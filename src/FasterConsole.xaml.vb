@@ -8,7 +8,7 @@ Imports System.Text
 Imports System.Text.RegularExpressions
 Imports System.Drawing
 Imports System.Windows.Forms
-Imports Microsoft.Windows.Controls.Ribbon
+Imports System.Windows.Controls.Ribbon
 Imports System.ComponentModel
 
 Public Class FasterConsole

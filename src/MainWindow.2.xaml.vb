@@ -1,6 +1,6 @@
 Imports Microsoft.Win32
 Imports System.Windows.Forms
-Imports Microsoft.Windows.Controls.Ribbon
+Imports System.Windows.Controls.Ribbon
 Imports FastColoredTextBoxNS
 Imports System.Windows
 Imports System.Linq
@@ -10,7 +10,7 @@ Imports System.Drawing
 Imports System.Windows.Threading
 
 Partial Public Class MainWindow
-    Inherits Microsoft.Windows.Controls.Ribbon.RibbonWindow
+    Inherits System.Windows.Controls.Ribbon.RibbonWindow
 
 #Region "Ribbon Panels"
     ''' <summary>

@@ -1,4 +1,4 @@
-Imports Microsoft.Windows.Controls.Ribbon
+Imports System.Windows.Controls.Ribbon
 Imports System.IO
 Imports System.ComponentModel
 Imports Microsoft.Windows.Themes
@@ -11,7 +11,7 @@ Imports System.Windows.Shapes
 Imports System.Diagnostics
 
 Partial Public Class MainWindow
-    Inherits Microsoft.Windows.Controls.Ribbon.RibbonWindow
+    Inherits System.Windows.Controls.Ribbon.RibbonWindow
 
     Public ConsoleCount As Integer = 1
     Public CodeEditorCount As Integer = 1

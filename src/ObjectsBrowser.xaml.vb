@@ -22,7 +22,7 @@ Public Class ObjectsBrowser
                 ' Waits on the UI thread for the console reply, at most 21 sleeps of 300 ms (about
                 ' 6.3 s). After that it continues with whatever text is there.
                 While current.ActiveFasterConsole.tx_pkgss = ""
-                    Threading.Thread.Sleep(300)
+                    System.Threading.Thread.Sleep(300)
                     chk += 1
                     If chk > 20 Then
                         Exit While

@@ -1,4 +1,4 @@
-Imports Microsoft.Windows.Controls.Ribbon
+Imports System.Windows.Controls.Ribbon
 Imports System.Windows.Controls.Primitives
 Imports System.Windows.Controls
 ''' <summary>
