@@ -29,6 +29,39 @@ Public Class myTextBox
         End Set
     End Property
 
+    Public Property TextWrapping As TextWrapping
+        Get
+            Return textBox.TextWrapping
+        End Get
+        Set(value As TextWrapping)
+            textBox.TextWrapping = value
+        End Set
+    End Property
+
+    ' Vertical offset of the tooltip set on this control.
+    Public Property TooltipInitVerticalOffset As Double
+        Get
+            Return ToolTipService.GetVerticalOffset(Me)
+        End Get
+        Set(value As Double)
+            ToolTipService.SetVerticalOffset(Me, value)
+        End Set
+    End Property
+
+    ' Grey hint shown in the box while it is empty.
+    Public Property myHint As String
+        Get
+            Return hint.Text
+        End Get
+        Set(value As String)
+            hint.Text = value
+        End Set
+    End Property
+
+    Private Sub textBox_TextChanged(sender As Object, e As TextChangedEventArgs) Handles textBox.TextChanged
+        hint.Visibility = If(textBox.Text = "", Visibility.Visible, Visibility.Hidden)
+    End Sub
+
     Private Sub tgButton_Checked(sender As System.Object, e As System.Windows.RoutedEventArgs) Handles tgButton.Checked
         ' The yellow background shows that the value will be quoted.
         textBox.Background = New SolidColorBrush(ColorConverter.ConvertFromString("#FFFFE879"))
