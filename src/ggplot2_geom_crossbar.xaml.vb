@@ -7,10 +7,8 @@ Imports System.Windows.Input
 ''' Dialog for the optional arguments of a ggplot2 crossbar layer. The caller shows it, then reads
 ''' IsApply and ReturnCode once it has closed.
 ''' </summary>
-<Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Public Class ggplot2_geom_crossbar
     Inherits System.Windows.Window
-    Implements System.Windows.Markup.IComponentConnector
 
     ''' <summary>
     ''' Set to True only by the apply path. Escape, the title-bar close and Button1 leave it False,
@@ -27,25 +25,6 @@ Public Class ggplot2_geom_crossbar
     ''' Loaded does not shrink a window the user has resized.
     ''' </summary>
     Private FirstLoad As Boolean = True
-
-    Friend WithEvents txt_mapping As FasterR.myTextBox
-    Friend WithEvents txt_data As FasterR.myTextBox
-    Friend WithEvents cb_stat As System.Windows.Controls.ComboBox
-    Friend WithEvents cb_position As System.Windows.Controls.ComboBox
-    Friend WithEvents txt_fatten As FasterR.myTextBox
-    Friend WithEvents txt_x As FasterR.myTextBox
-    Friend WithEvents txt_y As FasterR.myTextBox
-    Friend WithEvents txt_ymax As FasterR.myTextBox
-    Friend WithEvents txt_ymin As FasterR.myTextBox
-    Friend WithEvents txt_alpha As FasterR.myTextBox
-    Friend WithEvents txt_colour As FasterR.myTextBox
-    Friend WithEvents txt_fill As FasterR.myTextBox
-    Friend WithEvents txt_linetype As FasterR.myTextBox
-    Friend WithEvents txt_size As FasterR.myTextBox
-    Friend WithEvents Button2 As System.Windows.Controls.Button
-    Friend WithEvents Button1 As System.Windows.Controls.Button
-
-    Private _contentLoaded As Boolean
 
 #Region "Constructor and Loading and Closing"
 
@@ -227,95 +206,5 @@ Public Class ggplot2_geom_crossbar
     End Sub
 
 #End Region
-
-    <System.Diagnostics.DebuggerNonUserCodeAttribute(), _
-     System.CodeDom.Compiler.GeneratedCodeAttribute("PresentationBuildTasks", "4.0.0.0")> _
-    Public Sub InitializeComponent() Implements System.Windows.Markup.IComponentConnector.InitializeComponent
-        If _contentLoaded Then
-            Return
-        End If
-        _contentLoaded = True
-        Dim resourceLocater As System.Uri = New System.Uri("/FasterR;component/packages/ggplot2/ggplot2_geom_crossbar.xaml", System.UriKind.Relative)
-        System.Windows.Application.LoadComponent(Me, resourceLocater)
-    End Sub
-
-    <System.Diagnostics.DebuggerNonUserCodeAttribute(), _
-     System.CodeDom.Compiler.GeneratedCodeAttribute("PresentationBuildTasks", "4.0.0.0")> _
-    Friend Function _CreateDelegate(ByVal delegateType As System.Type, ByVal handler As String) As System.Delegate
-        Return [Delegate].CreateDelegate(delegateType, Me, handler)
-    End Function
-
-    <System.Diagnostics.DebuggerNonUserCodeAttribute(), _
-     System.CodeDom.Compiler.GeneratedCodeAttribute("PresentationBuildTasks", "4.0.0.0"), _
-     System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Never)> _
-    Public Sub Connect(ByVal connectionId As Integer, ByVal target As Object) Implements System.Windows.Markup.IComponentConnector.Connect
-        ' Ids follow the order of named elements in the compiled XAML, so this mapping must change
-        ' with any reordering there.
-        If (connectionId = 1) Then
-            Me.txt_mapping = CType(target, FasterR.myTextBox)
-            Return
-        End If
-        If (connectionId = 2) Then
-            Me.txt_data = CType(target, FasterR.myTextBox)
-            Return
-        End If
-        If (connectionId = 3) Then
-            Me.cb_stat = CType(target, System.Windows.Controls.ComboBox)
-            Return
-        End If
-        If (connectionId = 4) Then
-            Me.cb_position = CType(target, System.Windows.Controls.ComboBox)
-            Return
-        End If
-        If (connectionId = 5) Then
-            Me.txt_fatten = CType(target, FasterR.myTextBox)
-            Return
-        End If
-        If (connectionId = 6) Then
-            Me.txt_x = CType(target, FasterR.myTextBox)
-            Return
-        End If
-        If (connectionId = 7) Then
-            Me.txt_y = CType(target, FasterR.myTextBox)
-            Return
-        End If
-        If (connectionId = 8) Then
-            Me.txt_ymax = CType(target, FasterR.myTextBox)
-            Return
-        End If
-        If (connectionId = 9) Then
-            Me.txt_ymin = CType(target, FasterR.myTextBox)
-            Return
-        End If
-        If (connectionId = 10) Then
-            Me.txt_alpha = CType(target, FasterR.myTextBox)
-            Return
-        End If
-        If (connectionId = 11) Then
-            Me.txt_colour = CType(target, FasterR.myTextBox)
-            Return
-        End If
-        If (connectionId = 12) Then
-            Me.txt_fill = CType(target, FasterR.myTextBox)
-            Return
-        End If
-        If (connectionId = 13) Then
-            Me.txt_linetype = CType(target, FasterR.myTextBox)
-            Return
-        End If
-        If (connectionId = 14) Then
-            Me.txt_size = CType(target, FasterR.myTextBox)
-            Return
-        End If
-        If (connectionId = 15) Then
-            Me.Button2 = CType(target, System.Windows.Controls.Button)
-            Return
-        End If
-        If (connectionId = 16) Then
-            Me.Button1 = CType(target, System.Windows.Controls.Button)
-            Return
-        End If
-        Me._contentLoaded = True
-    End Sub
 
 End Class
