@@ -1116,3 +1116,61 @@ Public Class LoadedLibs
         m_Package = Package
     End Sub
 End Class
+''' <summary>
+''' One row of the object browser grid; the properties are the columns ls.objects names.
+''' </summary>
+Public Class CustomObj
+    Private m_Name As String
+    Private m_Type As String
+    Private m_Size As Decimal
+    Private m_Rows As Integer
+    Private m_Columns As Integer
+    Property Name() As String
+        Get
+            Return m_Name
+        End Get
+        Set(ByVal value As String)
+            m_Name = value
+        End Set
+    End Property
+    Property Type() As String
+        Get
+            Return m_Type
+        End Get
+        Set(ByVal value As String)
+            m_Type = value
+        End Set
+    End Property
+    Property Size() As Decimal
+        Get
+            Return m_Size
+        End Get
+        Set(ByVal value As Decimal)
+            m_Size = value
+        End Set
+    End Property
+    Property Rows() As Integer
+        Get
+            Return m_Rows
+        End Get
+        Set(ByVal value As Integer)
+            m_Rows = value
+        End Set
+    End Property
+    Property Columns() As Integer
+        Get
+            Return m_Columns
+        End Get
+        Set(ByVal value As Integer)
+            m_Columns = value
+        End Set
+    End Property
+
+    Sub New(ByVal name As String, ByVal type As String, ByVal size As Decimal, ByVal length0 As Integer, ByVal length1 As Integer)
+        m_Name = name
+        m_Type = type
+        m_Size = size
+        m_Rows = length0
+        m_Columns = length1
+    End Sub
+End Class
