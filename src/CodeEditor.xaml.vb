@@ -125,7 +125,7 @@ Public Class CodeEditor : Inherits UserControl
             ' the last "|".
             fnc = "(\b"
             For i As Integer = 0 To myfunctions.Count - 1
-                fnc &= "\b" & myfunctions(i).Command & "\b([(])|"
+                fnc &= "\b" & Regex.Escape(myfunctions(i).Command) & "\b([(])|"
             Next
             fnc &= " )"
         End If

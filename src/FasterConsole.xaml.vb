@@ -45,6 +45,7 @@ Public Class FasterConsole
         ' ignored packages are not reread by this handler.
         If FirstLoad Then
             Load_Editor()
+            Process_Restart_Click(Nothing, Nothing)
             FirstLoad = False
         End If
         ' Runs on every Loaded, as GotFocus does, so the console shown or focused last becomes the
@@ -165,12 +166,12 @@ Public Class FasterConsole
             End If
 
             ' Builds one alternation from the command names. For "mean" and "sd" it gives
-            ' "(\b\bmean\b([(])|\bsd\b([(])| )". Names are not escaped, so a dot in a name such as
-            ' is.na matches any character. The final " " alternative matches a single space. fnc
+            ' "(\b\bmean\b([(])|\bsd\b([(])| )". Names are escaped, so a dot in a name such as
+            ' is.na matches only a dot. The final " " alternative matches a single space. fnc
             ' stays empty when syntax colouring is off.
             fnc = "(\b"
             For i As Integer = 0 To R_Func.Count - 1
-                fnc &= "\b" & R_Func(i).Command & "\b([(])|"
+                fnc &= "\b" & Regex.Escape(R_Func(i).Command) & "\b([(])|"
             Next
             fnc &= " )"
 

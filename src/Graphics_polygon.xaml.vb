@@ -23,7 +23,7 @@ Public Class graphics_polygon
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Input.Key.F1 Then
             Dim my_main_window As MainWindow = Application.Current.MainWindow
-            my_main_window.myRHelp.GetFunctionHelpOut("lattice", "barchart") 'lattice needs to be installed for the help to work
+            my_main_window.myRHelp.GetFunctionHelpOut("graphics", "polygon")
         End If
     End Sub
     Private Sub my_Loaded(sender As Object, e As RoutedEventArgs) Handles Me.Loaded

@@ -24,7 +24,7 @@ Public Class RColorBrewer_brewer_pal
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Key.F1 Then
             Dim current As MainWindow = CType(Application.Current.MainWindow, MainWindow)
-            current.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            current.myRHelp.GetFunctionHelpOut("RColorBrewer", "brewer.pal")
         End If
     End Sub
 

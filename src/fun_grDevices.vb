@@ -378,7 +378,7 @@ Module fun_grDevices
                     End If
                 End If
             Case "hsv"
-                Dim MyWin As New grDevices_hcl
+                Dim MyWin As New grDevices_hsv
                 MyWin.ShowDialog()
                 If MyWin.isApply Then
                     If FunctionToo Then

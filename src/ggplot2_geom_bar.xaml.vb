@@ -38,7 +38,7 @@ Partial Public Class ggplot2_geom_bar
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Key.F1 Then
             Dim myWin As MainWindow = Application.Current.MainWindow
-            myWin.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            myWin.myRHelp.GetFunctionHelpOut("ggplot2", "geom_bar")
         End If
     End Sub
 

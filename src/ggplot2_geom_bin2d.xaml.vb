@@ -37,7 +37,7 @@ Partial Public Class ggplot2_geom_bin2d
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Key.F1 Then
             Dim myWin As MainWindow = Application.Current.MainWindow
-            myWin.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            myWin.myRHelp.GetFunctionHelpOut("ggplot2", "geom_bin2d")
         End If
     End Sub
 

@@ -34,7 +34,7 @@ Public Class ggplot2_geom_blank
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Key.F1 Then
             Dim mWin As MainWindow = Application.Current.MainWindow
-            mWin.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            mWin.myRHelp.GetFunctionHelpOut("ggplot2", "geom_blank")
         End If
     End Sub
 

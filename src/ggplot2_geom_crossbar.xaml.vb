@@ -71,7 +71,7 @@ Public Class ggplot2_geom_crossbar
         ElseIf e.Key = Key.F1 Then
             ' CType throws if the application's main window is not a MainWindow.
             Dim MyR As MainWindow = CType(Application.Current.MainWindow, MainWindow)
-            MyR.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            MyR.myRHelp.GetFunctionHelpOut("ggplot2", "geom_crossbar")
         End If
     End Sub
 

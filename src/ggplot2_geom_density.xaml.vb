@@ -69,7 +69,7 @@ Public Class ggplot2_geom_density
         ElseIf e.Key = Key.F1 Then
             ' CType throws if the application's main window is not a MainWindow.
             Dim MyR As MainWindow = CType(Application.Current.MainWindow, MainWindow)
-            MyR.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            MyR.myRHelp.GetFunctionHelpOut("ggplot2", "geom_density")
         End If
     End Sub
 

@@ -34,7 +34,7 @@ Public Class ggplot2_geom_errorbarh
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Key.F1 Then
             Dim MainW As MainWindow = CType(Application.Current.MainWindow, MainWindow)
-            MainW.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            MainW.myRHelp.GetFunctionHelpOut("ggplot2", "geom_errorbarh")
         End If
     End Sub
     Private Sub Button1_Click(sender As Object, e As System.Windows.RoutedEventArgs) Handles Button1.Click

@@ -37,7 +37,7 @@ Public Class ggplot2_geom_freqpoly
         If e.Key = Key.Enter Then Call Button2_Click(Nothing, Nothing)
         If e.Key = Key.F1 Then
             Dim activeWindow As MainWindow = DirectCast(Application.Current.MainWindow, MainWindow)
-            activeWindow.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            activeWindow.myRHelp.GetFunctionHelpOut("ggplot2", "geom_freqpoly")
         End If
     End Sub
 #End Region

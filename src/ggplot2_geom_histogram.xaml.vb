@@ -40,7 +40,7 @@ Public Class ggplot2_geom_histogram
             Button2_Click(Nothing, Nothing)
         ElseIf (e.Key = Key.F1) Then
             Dim mf As MainWindow = Application.Current.MainWindow
-            mf.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            mf.myRHelp.GetFunctionHelpOut("ggplot2", "geom_histogram")
 
         End If
 

@@ -39,7 +39,7 @@ Public Class ggplot2_geom_hline
             Button2_Click(Nothing, Nothing)
         ElseIf (e.Key = Key.F1) Then
             Dim mf As MainWindow = Application.Current.MainWindow
-            mf.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            mf.myRHelp.GetFunctionHelpOut("ggplot2", "geom_hline")
 
         End If
 

@@ -33,7 +33,7 @@ Public Class ggplot2_geom_jitter
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Windows.Input.Key.F1 Then
             Dim form As MainWindow = System.Windows.Application.Current.MainWindow
-            form.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            form.myRHelp.GetFunctionHelpOut("ggplot2", "geom_jitter")
         End If
     End Sub
 

@@ -34,7 +34,7 @@ Public Class ggplot2_geom_line
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Windows.Input.Key.F1 Then
             Dim form As MainWindow = System.Windows.Application.Current.MainWindow
-            form.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            form.myRHelp.GetFunctionHelpOut("ggplot2", "geom_line")
         End If
     End Sub
 

@@ -34,7 +34,7 @@ Public Class ggplot2_geom_linerange
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Input.Key.F1 Then
             Dim myCurrentWindow As MainWindow = Application.Current.MainWindow
-            myCurrentWindow.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            myCurrentWindow.myRHelp.GetFunctionHelpOut("ggplot2", "geom_linerange")
         End If
     End Sub
 

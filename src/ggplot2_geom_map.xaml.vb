@@ -31,7 +31,7 @@ Public Class ggplot2_geom_map
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Input.Key.F1 Then
             Dim myCurrentWindow As MainWindow = Application.Current.MainWindow
-            myCurrentWindow.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            myCurrentWindow.myRHelp.GetFunctionHelpOut("ggplot2", "geom_map")
         End If
     End Sub
 

@@ -41,7 +41,7 @@ Public Class ggplot2_geom_pointrange
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Key.F1 Then
             Dim f As MainWindow = Application.Current.MainWindow
-            f.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            f.myRHelp.GetFunctionHelpOut("ggplot2", "geom_pointrange")
         End If
     End Sub
 

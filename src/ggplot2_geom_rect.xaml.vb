@@ -36,7 +36,7 @@ Public Class ggplot2_geom_rect
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Key.F1 Then
             Dim ThisWin As MainWindow = Application.Current.MainWindow
-            ThisWin.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            ThisWin.myRHelp.GetFunctionHelpOut("ggplot2", "geom_rect")
         End If
     End Sub
     Private Sub Button1_Click(sender As Object, e As RoutedEventArgs) Handles Button1.Click

@@ -32,7 +32,7 @@ Public Class ggplot2_geom_text
             Call Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Key.F1 Then
             Dim MW As MainWindow = Application.Current.MainWindow
-            MW.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            MW.myRHelp.GetFunctionHelpOut("ggplot2", "geom_text")
         End If
     End Sub
 

@@ -29,7 +29,7 @@ Public Class ggplot2_ggplot_data_frame
             Call Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Key.F1 Then
             Dim MW As MainWindow = Application.Current.MainWindow
-            MW.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            MW.myRHelp.GetFunctionHelpOut("ggplot2", "ggplot")
         End If
     End Sub
 

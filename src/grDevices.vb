@@ -20,7 +20,7 @@ Public Class grDevices_cm_colors
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Input.Key.F1 Then
             Dim MainWindow As MainWindow = Application.Current.MainWindow
-            MainWindow.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            MainWindow.myRHelp.GetFunctionHelpOut("grDevices", "cm.colors")
         End If
     End Sub
 
@@ -83,7 +83,7 @@ Public Class grDevices_col2rgb
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Input.Key.F1 Then
             Dim MainWindow As MainWindow = Application.Current.MainWindow
-            MainWindow.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            MainWindow.myRHelp.GetFunctionHelpOut("grDevices", "col2rgb")
         End If
     End Sub
 
@@ -149,7 +149,7 @@ Public Class grDevices_colorRampPalette
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Input.Key.F1 Then
             Dim MainWindow As MainWindow = Application.Current.MainWindow
-            MainWindow.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            MainWindow.myRHelp.GetFunctionHelpOut("grDevices", "colorRampPalette")
         End If
     End Sub
 

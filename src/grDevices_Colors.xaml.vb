@@ -45,7 +45,7 @@ Public Class grDevices_Colors
             ' any other type.
             Dim frm As MainWindow = Application.Current.MainWindow
             ' The help topic is fixed and does not change with the selected colours.
-            frm.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            frm.myRHelp.GetFunctionHelpOut("grDevices", "colors")
         End If
     End Sub
 

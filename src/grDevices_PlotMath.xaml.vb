@@ -57,7 +57,7 @@ Public Class grDevices_PlotMath
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = System.Windows.Input.Key.F1 Then
             Dim mw As MainWindow = System.Windows.Application.Current.MainWindow
-            mw.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            mw.myRHelp.GetFunctionHelpOut("grDevices", "plotmath")
         End If
     End Sub
 

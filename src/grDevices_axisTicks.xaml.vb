@@ -22,7 +22,7 @@ Public Class grDevices_axisTicks
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Windows.Input.Key.F1 Then
             Dim ff As MainWindow = Application.Current.MainWindow
-            ff.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            ff.myRHelp.GetFunctionHelpOut("grDevices", "axisTicks")
         End If
     End Sub
 

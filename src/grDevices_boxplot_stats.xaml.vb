@@ -16,7 +16,7 @@ Public Class grDevices_boxplot_stats
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Key.F1 Then
             Dim f As MainWindow = Application.Current.MainWindow
-            f.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            f.myRHelp.GetFunctionHelpOut("grDevices", "boxplot.stats")
         End If
     End Sub
 

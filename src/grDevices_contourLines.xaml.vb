@@ -15,7 +15,7 @@ Public Class grDevices_contourLines
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Key.F1 Then
             Dim f As MainWindow = Application.Current.MainWindow
-            f.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            f.myRHelp.GetFunctionHelpOut("grDevices", "contourLines")
         End If
     End Sub
 

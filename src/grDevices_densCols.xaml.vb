@@ -17,7 +17,7 @@ Public Class grDevices_densCols
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Key.F1 Then
             Dim f As MainWindow = Application.Current.MainWindow
-            f.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            f.myRHelp.GetFunctionHelpOut("grDevices", "densCols")
         End If
     End Sub
     Private Sub my_Loaded(sender As Object, e As System.Windows.RoutedEventArgs) Handles Me.Loaded

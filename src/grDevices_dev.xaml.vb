@@ -16,7 +16,7 @@ Public Class grDevices_dev
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Key.F1 Then
             Dim f As MainWindow = Application.Current.MainWindow
-            f.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            f.myRHelp.GetFunctionHelpOut("grDevices", "dev.capture")
         End If
     End Sub
     Private Sub my_Loaded(sender As Object, e As System.Windows.RoutedEventArgs) Handles Me.Loaded

@@ -32,7 +32,7 @@ Public Class grDevices_dev2bitmap
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Key.F1 Then
             Dim m As MainWindow = Application.Current.MainWindow
-            m.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            m.myRHelp.GetFunctionHelpOut("grDevices", "dev2bitmap")
         End If
     End Sub
 

@@ -25,7 +25,7 @@ Public Class grDevices_dev_copy
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Key.F1 Then
             Dim m As MainWindow = Application.Current.MainWindow
-            m.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            m.myRHelp.GetFunctionHelpOut("grDevices", "dev.copy")
         End If
     End Sub
 

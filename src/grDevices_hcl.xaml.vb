@@ -20,7 +20,7 @@ Public Class grDevices_hcl
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Key.F1 Then
             Dim f As MainWindow = Application.Current.MainWindow
-            f.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            f.myRHelp.GetFunctionHelpOut("grDevices", "hcl")
         End If
     End Sub
 

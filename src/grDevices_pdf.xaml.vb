@@ -25,7 +25,7 @@ Public Class grDevices_pdf
             ' The implicit cast assumes the application's main window is a MainWindow; any other
             ' type fails here.
             Dim f As MainWindow = Windows.Application.Current.MainWindow
-            f.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            f.myRHelp.GetFunctionHelpOut("grDevices", "pdf")
         End If
     End Sub
 

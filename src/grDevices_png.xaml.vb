@@ -19,7 +19,7 @@ Public Class grDevices_png
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Input.Key.F1 Then
             Dim f = CType(System.Windows.Application.Current.MainWindow, MainWindow)
-            f.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            f.myRHelp.GetFunctionHelpOut("grDevices", "png")
         End If
     End Sub
 

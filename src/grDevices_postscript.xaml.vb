@@ -30,7 +30,7 @@ Public Class grDevices_postscript
       Button2_Click(Nothing, Nothing)
     ElseIf e.Key = Windows.Input.Key.F1 Then
       Dim MainWin As MainWindow = Application.Current.MainWindow
-      MainWin.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+      MainWin.myRHelp.GetFunctionHelpOut("grDevices", "postscript")
     End If
   End Sub
   Private Sub my_Loaded(sender As Object, e As RoutedEventArgs) Handles Me.Loaded

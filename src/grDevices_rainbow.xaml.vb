@@ -22,7 +22,7 @@ Public Class grDevices_rainbow
             Exit Sub
         ElseIf e.Key = Key.F1 Then
             Dim f As MainWindow = System.Windows.Application.Current.MainWindow
-            f.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            f.myRHelp.GetFunctionHelpOut("grDevices", "rainbow")
         End If
     End Sub
 

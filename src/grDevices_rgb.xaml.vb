@@ -23,7 +23,7 @@ Public Class grDevices_rgb
             Exit Sub
         ElseIf e.Key = Key.F1 Then
             Dim f As MainWindow = System.Windows.Application.Current.MainWindow
-            f.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            f.myRHelp.GetFunctionHelpOut("grDevices", "rgb")
         End If
     End Sub
 

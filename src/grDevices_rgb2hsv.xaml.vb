@@ -19,7 +19,7 @@ Public Class grDevices_rgb2hsv
             Exit Sub
         ElseIf e.Key = Key.F1 Then
             Dim f As MainWindow = System.Windows.Application.Current.MainWindow
-            f.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            f.myRHelp.GetFunctionHelpOut("grDevices", "rgb2hsv")
         End If
     End Sub
 

@@ -18,7 +18,7 @@ Public Class grDevices_savePlot
             Exit Sub
         ElseIf e.Key = Key.F1 Then
             Dim f As MainWindow = System.Windows.Application.Current.MainWindow
-            f.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            f.myRHelp.GetFunctionHelpOut("grDevices", "savePlot")
         End If
     End Sub
 

@@ -28,7 +28,7 @@ Public Class grDevices_svg
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Input.Key.F1 Then
             Dim m_MainWindow As MainWindow = Application.Current.MainWindow
-            m_MainWindow.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            m_MainWindow.myRHelp.GetFunctionHelpOut("grDevices", "svg")
         End If
 
     End Sub

@@ -24,7 +24,7 @@ Public Class grDevices_terrain_colors
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Input.Key.F1 Then
             Dim m_MainWindow As MainWindow = Application.Current.MainWindow
-            m_MainWindow.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            m_MainWindow.myRHelp.GetFunctionHelpOut("grDevices", "terrain.colors")
         End If
 
     End Sub

@@ -19,7 +19,7 @@ Public Class grDevices_winGraph
         End If
         If e.Key = Key.F1 Then
             Dim myMain As MainWindow = Application.Current.MainWindow
-            myMain.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            myMain.myRHelp.GetFunctionHelpOut("grDevices", "win.graph")
         End If
     End Sub
 

@@ -28,7 +28,7 @@ Public Class grDevices_windows
         End If
         If e.Key = Key.F1 Then
             Dim myMain As MainWindow = Application.Current.MainWindow
-            myMain.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            myMain.myRHelp.GetFunctionHelpOut("grDevices", "windows")
         End If
     End Sub
 

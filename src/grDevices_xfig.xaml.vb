@@ -25,7 +25,7 @@ Public Class grDevices_xfig
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Input.Key.F1 Then
             Dim myWin As MainWindow = Application.Current.MainWindow
-            myWin.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            myWin.myRHelp.GetFunctionHelpOut("grDevices", "xfig")
         End If
     End Sub
 

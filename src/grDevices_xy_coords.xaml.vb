@@ -18,7 +18,7 @@ Public Class grDevices_xy_coords
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Input.Key.F1 Then
             Dim myWin As MainWindow = Application.Current.MainWindow
-            myWin.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            myWin.myRHelp.GetFunctionHelpOut("grDevices", "xy.coords")
         End If
     End Sub
 

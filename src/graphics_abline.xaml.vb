@@ -23,7 +23,7 @@ Public Class graphics_abline
             Button2_Click(Nothing, Nothing)
         ElseIf (e.Key = Key.F1) Then
             Dim f As MainWindow = Application.Current.MainWindow
-            f.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            f.myRHelp.GetFunctionHelpOut("graphics", "abline")
         End If
     End Sub
 

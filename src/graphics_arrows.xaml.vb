@@ -23,7 +23,7 @@ Public Class graphics_arrows
             Button2_Click(Nothing, Nothing)
         ElseIf (e.Key = Key.F1) Then
             Dim f As MainWindow = Application.Current.MainWindow
-            f.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            f.myRHelp.GetFunctionHelpOut("graphics", "arrows")
         End If
     End Sub
 

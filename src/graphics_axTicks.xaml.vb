@@ -20,7 +20,7 @@ Public Class graphics_axTicks
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Key.F1 Then
             Dim myWin As MainWindow = CType(Application.Current.MainWindow, MainWindow)
-            myWin.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            myWin.myRHelp.GetFunctionHelpOut("graphics", "axTicks")
         End If
     End Sub
     Private Sub my_Loaded(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles Me.Loaded 'this happens twice : first (small form) will be used for measurement

@@ -29,7 +29,7 @@ Public Class graphics_axis
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Key.F1 Then
             Dim f As MainWindow = Application.Current.MainWindow
-            f.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            f.myRHelp.GetFunctionHelpOut("graphics", "axis")
         End If
     End Sub
     Private Sub my_Loaded(sender As Object, e As RoutedEventArgs) Handles Me.Loaded

@@ -19,7 +19,7 @@ Public Class graphics_Axis2
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Key.F1 Then
             Dim ParentForm As MainWindow = Application.Current.MainWindow
-            ParentForm.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            ParentForm.myRHelp.GetFunctionHelpOut("graphics", "Axis")
         End If
     End Sub
 

@@ -19,7 +19,7 @@ Class graphics_axis_POSIXct
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Key.F1 Then
             Dim ParentForm As MainWindow = Application.Current.MainWindow
-            ParentForm.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            ParentForm.myRHelp.GetFunctionHelpOut("graphics", "axis.POSIXct")
         End If
     End Sub
 

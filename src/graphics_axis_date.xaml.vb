@@ -18,7 +18,7 @@ Public Class graphics_axis_Date
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Key.F1 Then
             Dim ParentForm As MainWindow = Application.Current.MainWindow
-            ParentForm.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            ParentForm.myRHelp.GetFunctionHelpOut("graphics", "axis.Date")
         End If
     End Sub
 

@@ -25,7 +25,7 @@ Partial Public Class graphics_barplot
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Key.F1 Then
             Dim f As MainWindow = Application.Current.MainWindow
-            f.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            f.myRHelp.GetFunctionHelpOut("graphics", "barplot")
         End If
     End Sub
 

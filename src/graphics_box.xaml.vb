@@ -26,7 +26,7 @@ Partial Public Class graphics_box
 			Call Button2_Click(Nothing, Nothing)
 		ElseIf e.Key = Key.F1 Then
 			Dim win As MainWindow = Application.Current.MainWindow
-			win.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+			win.myRHelp.GetFunctionHelpOut("graphics", "box")
 		End If
 	End Sub
 

@@ -26,7 +26,7 @@ Public Class graphics_bxp
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Key.F1 Then
             Dim MainWin As MainWindow = Application.Current.MainWindow
-            MainWin.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            MainWin.myRHelp.GetFunctionHelpOut("graphics", "bxp")
         End If
     End Sub
 

@@ -37,7 +37,7 @@ Partial Public Class graphics_curve
             Button2_Click(Nothing, Nothing)
         ElseIf (e.Key = Input.Key.F1) Then
             Dim cmain As MainWindow = CType(Application.Current.MainWindow, MainWindow)
-            cmain.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            cmain.myRHelp.GetFunctionHelpOut("graphics", "curve")
         End If
     End Sub
 

@@ -35,7 +35,7 @@ Partial Public Class graphics_dotchart
             Button2_Click(Nothing, Nothing)
         ElseIf (e.Key = Input.Key.F1) Then
             Dim cmain As MainWindow = CType(Application.Current.MainWindow, MainWindow)
-            cmain.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            cmain.myRHelp.GetFunctionHelpOut("graphics", "dotchart")
         End If
     End Sub
 

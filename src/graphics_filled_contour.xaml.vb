@@ -22,7 +22,7 @@ Public Class graphics_filled_contour
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Key.F1 Then
             Dim parent As MainWindow = System.Windows.Application.Current.MainWindow
-            parent.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            parent.myRHelp.GetFunctionHelpOut("graphics", "filled.contour")
         End If
 
     End Sub

@@ -19,7 +19,7 @@ Public Class graphics_fourfoldplot
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Key.F1 Then
             Dim parent As MainWindow = System.Windows.Application.Current.MainWindow
-            parent.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            parent.myRHelp.GetFunctionHelpOut("graphics", "fourfoldplot")
         End If
     End Sub
 

@@ -25,7 +25,7 @@ Public Class graphics_grid
         End If
         If e.Key = Input.Key.F1 Then
             Dim f As MainWindow = Application.Current.MainWindow
-            f.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            f.myRHelp.GetFunctionHelpOut("graphics", "grid")
         End If
     End Sub
 

@@ -21,7 +21,7 @@ Public Class graphics_hist
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Input.Key.F1 Then
             Dim f As MainWindow = CType(Application.Current.MainWindow, MainWindow)
-            f.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            f.myRHelp.GetFunctionHelpOut("graphics", "hist")
         End If
     End Sub
 

@@ -20,7 +20,7 @@ Public Class graphics_layout
 
         ElseIf e.Key = Key.F1 Then
             Dim f As MainWindow = CType(Application.Current.MainWindow, MainWindow)
-            f.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            f.myRHelp.GetFunctionHelpOut("graphics", "layout")
         End If
     End Sub
 

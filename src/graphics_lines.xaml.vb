@@ -34,7 +34,7 @@ Public Class graphics_lines
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Key.F1 Then
             Dim MyFR As MainWindow = Application.Current.MainWindow
-            MyFR.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            MyFR.myRHelp.GetFunctionHelpOut("graphics", "lines")
         End If
     End Sub
 

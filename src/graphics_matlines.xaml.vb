@@ -30,7 +30,7 @@ Public Class graphics_matlines
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Key.F1 Then
             Dim MyFR As MainWindow = Application.Current.MainWindow
-            MyFR.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            MyFR.myRHelp.GetFunctionHelpOut("graphics", "matlines")
         End If
     End Sub
 

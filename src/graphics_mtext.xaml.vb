@@ -13,7 +13,7 @@ Public Class graphics_mtext
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Windows.Input.Key.F1 Then 'open online help
             Dim CurWin As MainWindow = Application.Current.MainWindow
-            CurWin.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            CurWin.myRHelp.GetFunctionHelpOut("graphics", "mtext")
         End If
     End Sub
 

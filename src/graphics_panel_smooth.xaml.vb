@@ -23,7 +23,7 @@ Public Class graphics_panel_smooth
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Key.F1 Then ' Help.
             Dim myApp As MainWindow = CType(System.Windows.Application.Current.MainWindow, MainWindow)
-            myApp.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            myApp.myRHelp.GetFunctionHelpOut("graphics", "panel.smooth")
         End If
 
     End Sub

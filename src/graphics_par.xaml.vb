@@ -24,7 +24,7 @@ Public Class graphics_par
             ' The application's main window must be a MainWindow. The narrowing assignment throws
             ' if it is some other window type.
             Dim tmp As MainWindow = Application.Current.MainWindow
-            tmp.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            tmp.myRHelp.GetFunctionHelpOut("graphics", "par")
         End If
     End Sub
 

@@ -30,7 +30,7 @@ Partial Public Class graphics_persp
 
         ElseIf e.Key = Input.Key.F1 Then
             Dim f As MainWindow = Application.Current.MainWindow
-            f.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            f.myRHelp.GetFunctionHelpOut("graphics", "persp")
 
         End If
     End Sub

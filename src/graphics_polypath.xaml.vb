@@ -26,7 +26,7 @@ Public Class graphics_polypath
         ElseIf e.Key = Windows.Input.Key.F1 Then
             'HELP
             Dim f As MainWindow = System.Windows.Application.Current.MainWindow
-            f.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            f.myRHelp.GetFunctionHelpOut("graphics", "polypath")
         End If
     End Sub
 

@@ -25,7 +25,7 @@ Public Class graphics_rasterImage
         ElseIf e.Key = Windows.Input.Key.F1 Then
             'HELP
             Dim f As MainWindow = System.Windows.Application.Current.MainWindow
-            f.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            f.myRHelp.GetFunctionHelpOut("graphics", "rasterImage")
         End If
     End Sub
 

@@ -16,7 +16,7 @@ Public Class graphics_rect
             Me.Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Input.Key.F1 Then
             Dim myMainWindown As MainWindow = Application.Current.MainWindow
-            myMainWindown.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            myMainWindown.myRHelp.GetFunctionHelpOut("graphics", "rect")
         End If
     End Sub
 

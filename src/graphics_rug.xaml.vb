@@ -10,7 +10,7 @@ Public Class graphics_rug
             Me.Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Input.Key.F1 Then
             Dim myMainWindown As MainWindow = Application.Current.MainWindow
-            myMainWindown.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            myMainWindown.myRHelp.GetFunctionHelpOut("graphics", "rug")
         End If
     End Sub
 

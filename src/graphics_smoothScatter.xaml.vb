@@ -22,7 +22,7 @@ Public Class graphics_smoothScatter
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Key.F1 Then
             Dim f As MainWindow = CType(Application.Current.MainWindow, MainWindow)
-            f.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            f.myRHelp.GetFunctionHelpOut("graphics", "smoothScatter")
         End If
     End Sub
     Private Sub my_Loaded(sender As Object, e As RoutedEventArgs) Handles Me.Loaded

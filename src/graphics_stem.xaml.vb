@@ -22,7 +22,7 @@ Public Class graphics_stem
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Key.F1 Then
             Dim myMainWindow As MainWindow = CType(Application.Current.MainWindow, MainWindow)
-            myMainWindow.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            myMainWindow.myRHelp.GetFunctionHelpOut("graphics", "stem")
         End If
     End Sub
 

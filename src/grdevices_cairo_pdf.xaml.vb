@@ -31,7 +31,7 @@ Public Class grDevices_cairo_pdf
             Me.Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Key.F1 Then
             Dim f As MainWindow = Application.Current.MainWindow
-            f.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            f.myRHelp.GetFunctionHelpOut("grDevices", "cairo_pdf")
         End If
     End Sub
 

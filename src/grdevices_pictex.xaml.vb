@@ -18,7 +18,7 @@ Partial Public Class rgDevices_pictex
             Me.Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Key.F1 Then
             Dim f = DirectCast(Application.Current.MainWindow, MainWindow)
-            f.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            f.myRHelp.GetFunctionHelpOut("grDevices", "pictex")
         End If
     End Sub
 

@@ -20,7 +20,7 @@ Public Class grDevices_tiff
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Key.F1 Then
             Dim myMainWindow As MainWindow = System.Windows.Application.Current.MainWindow
-            myMainWindow.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            myMainWindow.myRHelp.GetFunctionHelpOut("grDevices", "tiff")
         End If
     End Sub
 

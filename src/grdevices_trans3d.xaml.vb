@@ -16,7 +16,7 @@ Public Class grDevices_trans3d
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Key.F1 Then
             Dim myMainWindow As MainWindow = System.Windows.Application.Current.MainWindow
-            myMainWindow.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            myMainWindow.myRHelp.GetFunctionHelpOut("grDevices", "trans3d")
         End If
     End Sub
 

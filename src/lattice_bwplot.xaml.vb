@@ -30,7 +30,7 @@ Public Class lattice_bwplot
             Button2_Click(Nothing, Nothing)
         ElseIf (e.Key = Key.F1) Then
             Dim f As MainWindow = CType(Application.Current.MainWindow(), MainWindow)
-            f.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            f.myRHelp.GetFunctionHelpOut("lattice", "bwplot")
         End If
     End Sub
 

@@ -28,7 +28,7 @@ Public Class lattice_contourplot
             Button2_Click(Nothing, Nothing)
         ElseIf (e.Key = Key.F1) Then
             Dim mainWin As MainWindow = Application.Current.MainWindow
-            mainWin.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            mainWin.myRHelp.GetFunctionHelpOut("lattice", "contourplot")
         End If
     End Sub
 

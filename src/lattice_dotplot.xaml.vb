@@ -25,7 +25,7 @@ Partial Public Class lattice_dotplot
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Key.F1 Then
             Dim f As MainWindow = Application.Current.MainWindow
-            f.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            f.myRHelp.GetFunctionHelpOut("lattice", "dotplot")
         End If
     End Sub
 

@@ -26,7 +26,7 @@ Public Class lattice_draw_colorkey
             Button2_Click()
         ElseIf e.Key = Key.F1 Then
             Dim MYCallingWindow As MainWindow = CType(Application.Current.MainWindow, MainWindow)
-            MYCallingWindow.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            MYCallingWindow.myRHelp.GetFunctionHelpOut("lattice", "draw.colorkey")
         End If
     End Sub
 

@@ -27,7 +27,7 @@ Public Class lattice_draw_key
             Button2_Click()
         ElseIf e.Key = Key.F1 Then
             Dim MYCallingWindow As MainWindow = CType(Application.Current.MainWindow, MainWindow)
-            MYCallingWindow.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            MYCallingWindow.myRHelp.GetFunctionHelpOut("lattice", "draw.key")
         End If
     End Sub
 

@@ -35,7 +35,7 @@ Public Class lattice_histogram
             ' This relies on the application's main window being a MainWindow that exposes
             ' myRHelp.
             Dim F As MainWindow = Application.Current.MainWindow
-            F.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            F.myRHelp.GetFunctionHelpOut("lattice", "histogram")
         End If
     End Sub
 

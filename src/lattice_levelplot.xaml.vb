@@ -41,7 +41,7 @@ Public Class lattice_levelplot
             ' Implicit conversion: this assumes the application's main window is the MainWindow
             ' type.
             Dim myMainwindow As MainWindow = Application.Current.MainWindow
-            myMainwindow.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            myMainwindow.myRHelp.GetFunctionHelpOut("lattice", "levelplot")
         End If
     End Sub
     ''' <summary>

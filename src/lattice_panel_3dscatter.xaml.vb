@@ -32,7 +32,7 @@ Public Class lattice_panel_3dscatter
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Key.F1 Then
             Dim ParentWin As MainWindow = Application.Current.MainWindow
-            ParentWin.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            ParentWin.myRHelp.GetFunctionHelpOut("lattice", "panel.3dscatter")
         End If
     End Sub
     Private Sub my_Loaded(sender As Object, e As RoutedEventArgs) Handles Me.Loaded

@@ -28,7 +28,7 @@ Public Class lattice_panel_3dwire
 
         If e.Key = Key.F1 Then
             Dim f As MainWindow = System.Windows.Application.Current.MainWindow
-            f.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            f.myRHelp.GetFunctionHelpOut("lattice", "panel.3dwire")
             Exit Sub
         End If
 

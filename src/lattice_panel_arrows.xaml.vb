@@ -25,7 +25,7 @@ Partial Public Class lattice_panel_arrows
             Me.Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Key.F1 Then
             Dim f As MainWindow = Application.Current.MainWindow
-            f.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            f.myRHelp.GetFunctionHelpOut("lattice", "panel.arrows")
         End If
     End Sub
     Private Sub my_Loaded(sender As Object, e As RoutedEventArgs) Handles Me.Loaded

@@ -28,8 +28,8 @@ Public Class lattice_panel_axis
             ' This relies on the application's main window being a MainWindow that exposes
             ' myRHelp.
             Dim f2 As MainWindow = Windows.Application.Current.MainWindow
-            ' F1 opens the help for lattice's barchart function.
-            f2.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            ' F1 opens the help for lattice's panel.axis function.
+            f2.myRHelp.GetFunctionHelpOut("lattice", "panel.axis")
         End If
     End Sub
 

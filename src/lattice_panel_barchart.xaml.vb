@@ -27,7 +27,7 @@ Partial Public Class lattice_panel_barchart
         ElseIf e.Key = Input.Key.F1 Then
             ' Assumes the application's main window is a MainWindow.
             Dim f As MainWindow = Application.Current.MainWindow
-            f.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            f.myRHelp.GetFunctionHelpOut("lattice", "panel.barchart")
         End If
     End Sub
 

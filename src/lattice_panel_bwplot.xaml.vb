@@ -23,7 +23,7 @@ Public Class lattice_panel_bwplot
         ElseIf e.Key = Key.F1 Then
             ' Requires the application's main window to be a MainWindow.
             Dim myUI As MainWindow = System.Windows.Application.Current.MainWindow
-            myUI.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            myUI.myRHelp.GetFunctionHelpOut("lattice", "panel.bwplot")
         End If
     End Sub
 

@@ -24,7 +24,7 @@ Partial Public Class lattice_panel_cloud
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = System.Windows.Input.Key.F1 Then
             Dim myMain As MainWindow = Application.Current.MainWindow
-            myMain.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            myMain.myRHelp.GetFunctionHelpOut("lattice", "panel.cloud")
         End If
     End Sub
 

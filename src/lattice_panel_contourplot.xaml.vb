@@ -32,7 +32,7 @@ Public Class lattice_panel_contourplot
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Key.F1 Then
             Dim mainWin As MainWindow = Application.Current.MainWindow
-            mainWin.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            mainWin.myRHelp.GetFunctionHelpOut("lattice", "panel.contourplot")
         End If
     End Sub
 

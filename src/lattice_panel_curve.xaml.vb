@@ -20,7 +20,7 @@ Public Class lattice_panel_curve
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Key.F1 Then
             Dim mainWin As MainWindow = Application.Current.MainWindow
-            mainWin.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            mainWin.myRHelp.GetFunctionHelpOut("lattice", "panel.curve")
         End If
     End Sub
 

@@ -23,7 +23,7 @@ Public Class lattice_panel_densityplot
         If e.Key = Key.Enter Then Button2_Click(Nothing, Nothing)
         If e.Key = Key.F1 Then
             Dim f As MainWindow = Application.Current.MainWindow
-            f.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            f.myRHelp.GetFunctionHelpOut("lattice", "panel.densityplot")
         End If
     End Sub
 

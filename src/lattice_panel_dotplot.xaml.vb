@@ -22,7 +22,7 @@ Public Class lattice_panel_dotplot
         If e.Key = Key.Enter Then Button2_Click(Nothing, Nothing)
         If e.Key = Key.F1 Then
             Dim f As MainWindow = Application.Current.MainWindow
-            f.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            f.myRHelp.GetFunctionHelpOut("lattice", "panel.dotplot")
         End If
     End Sub
 

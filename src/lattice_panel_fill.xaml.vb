@@ -17,7 +17,7 @@ Public Class lattice_panel_fill
         If e.Key = Key.Enter Then Button2_Click(Nothing, Nothing)
         If e.Key = Key.F1 Then
             Dim f As MainWindow = Application.Current.MainWindow
-            f.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            f.myRHelp.GetFunctionHelpOut("lattice", "panel.fill")
         End If
     End Sub
 

@@ -29,7 +29,7 @@ Public Class lattice_panel_grid
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Windows.Input.Key.F1 Then
             Dim myMain As MainWindow = CType(System.Windows.Application.Current.MainWindow, MainWindow)
-            myMain.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            myMain.myRHelp.GetFunctionHelpOut("lattice", "panel.grid")
         End If
 
     End Sub

@@ -30,7 +30,7 @@ Public Class lattice_panel_histogram
         ElseIf e.Key = Windows.Input.Key.F1 Then
             Dim myMain As MainWindow = CType(System.Windows.Application.Current.MainWindow, MainWindow)
             ' The cast throws if the application's main window is not a MainWindow.
-            myMain.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            myMain.myRHelp.GetFunctionHelpOut("lattice", "panel.histogram")
         End If
 
     End Sub

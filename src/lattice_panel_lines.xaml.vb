@@ -21,7 +21,7 @@ Public Class lattice_panel_lines
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Input.Key.F1 Then
             Dim frmMain = DirectCast(Application.Current.MainWindow, MainWindow)
-            frmMain.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            frmMain.myRHelp.GetFunctionHelpOut("lattice", "panel.lines")
         End If
     End Sub
     Private Sub my_Loaded(sender As Object, e As RoutedEventArgs) Handles Me.Loaded

@@ -22,7 +22,7 @@ Partial Public Class lattice_panel_parallel
             ' The application's main window is taken as a MainWindow, and the package and topic
             ' are handed to its R help object.
             Dim w As MainWindow = Application.Current.MainWindow
-            w.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            w.myRHelp.GetFunctionHelpOut("lattice", "panel.parallel")
         End If
     End Sub
 
@@ -204,7 +204,7 @@ Partial Public Class lattice_panel_points
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Windows.Input.Key.F1 Then
             Dim w As MainWindow = Application.Current.MainWindow
-            w.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            w.myRHelp.GetFunctionHelpOut("lattice", "panel.points")
         End If
     End Sub
 

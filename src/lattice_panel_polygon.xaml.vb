@@ -20,7 +20,7 @@ Public Class lattice_panel_polygon
             Me.Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Key.F1 Then
             Dim M_MainWindow As MainWindow = Application.Current.MainWindow
-            M_MainWindow.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            M_MainWindow.myRHelp.GetFunctionHelpOut("lattice", "panel.polygon")
         End If
     End Sub
 

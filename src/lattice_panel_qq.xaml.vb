@@ -23,7 +23,7 @@ Public Class lattice_panel_qq
             ' The main window is assumed to be a MainWindow, because this assignment converts it
             ' without checking.
             Dim fRMain As MainWindow = Application.Current.MainWindow
-            fRMain.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            fRMain.myRHelp.GetFunctionHelpOut("lattice", "panel.qq")
 
         End If
     End Sub

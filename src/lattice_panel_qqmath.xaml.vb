@@ -24,7 +24,7 @@ Public Class lattice_panel_qqmath
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Key.F1 Then
             Dim f_mainwindow As MainWindow = Application.Current.MainWindow
-            Call f_mainwindow.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            Call f_mainwindow.myRHelp.GetFunctionHelpOut("lattice", "panel.qqmath")
         End If
     End Sub
 

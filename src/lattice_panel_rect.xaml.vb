@@ -23,7 +23,7 @@ Public Class lattice_panel_rect
         ElseIf e.Key = Input.Key.F1 Then
             Dim f As FasterR.MainWindow = CType(System.Windows.Application.Current.MainWindow, FasterR.MainWindow)
 
-            f.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            f.myRHelp.GetFunctionHelpOut("lattice", "panel.rect")
         End If
     End Sub
     Private Sub my_Loaded(sender As Object, e As RoutedEventArgs) Handles Me.Loaded

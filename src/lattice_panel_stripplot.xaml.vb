@@ -20,7 +20,7 @@ Public Class lattice_panel_stripplot
         End If
         If e.Key = Windows.Input.Key.F1 Then
             Dim f As MainWindow = Application.Current.MainWindow
-            f.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            f.myRHelp.GetFunctionHelpOut("lattice", "panel.stripplot")
         End If
     End Sub
 

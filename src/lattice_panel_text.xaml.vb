@@ -19,7 +19,7 @@ Public Class lattice_panel_text
         End If
         If e.Key = Windows.Input.Key.F1 Then
             Dim f As MainWindow = Application.Current.MainWindow
-            f.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            f.myRHelp.GetFunctionHelpOut("lattice", "panel.text")
         End If
     End Sub
 

@@ -36,7 +36,7 @@ Public Class lattice_panel_violin
             ' Assumes the application's main window is a MainWindow; any other type fails this
             ' conversion.
             Dim f As MainWindow = System.Windows.Application.Current.MainWindow
-            f.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            f.myRHelp.GetFunctionHelpOut("lattice", "panel.violin")
         End If
     End Sub
 

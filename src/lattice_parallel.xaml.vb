@@ -36,7 +36,7 @@ Public Class lattice_parallel
             ' CType throws if the application's main window is not a MainWindow. If there is no
             ' main window, the next line fails on Nothing.
             Dim main As MainWindow = CType(Application.Current.MainWindow, MainWindow)
-            main.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            main.myRHelp.GetFunctionHelpOut("lattice", "parallel")
         End If
     End Sub
 

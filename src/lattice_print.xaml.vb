@@ -17,7 +17,7 @@ Public Class lattice_print
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Key.F1 Then
             Dim frm As MainWindow = Application.Current.MainWindow
-            frm.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            frm.myRHelp.GetFunctionHelpOut("lattice", "print.trellis")
         End If
     End Sub
 

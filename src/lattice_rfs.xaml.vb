@@ -28,7 +28,7 @@ Public Class lattice_rfs
             Button2_Click(Nothing, Nothing)
         ElseIf e.Key = Key.F1 Then
             Dim M As MainWindow = System.Windows.Application.Current.MainWindow
-            M.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            M.myRHelp.GetFunctionHelpOut("lattice", "rfs")
         End If
     End Sub
 

@@ -29,7 +29,7 @@ Public Class lattice_simpleKey
                 Button2_Click(Nothing, Nothing)
             Case Key.F1
                 Dim f As MainWindow = Application.Current.MainWindow
-                f.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+                f.myRHelp.GetFunctionHelpOut("lattice", "simpleKey")
             Case Else
 
         End Select

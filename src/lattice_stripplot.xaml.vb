@@ -24,7 +24,7 @@ Public Class lattice_stripplot
         ElseIf e.Key = Key.F1 Then
             ' CType throws if the application's main window is not a MainWindow.
             Dim f As MainWindow = CType(System.Windows.Application.Current.MainWindow, MainWindow)
-            f.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            f.myRHelp.GetFunctionHelpOut("lattice", "stripplot")
         End If
     End Sub
     Private Sub my_Loaded(sender As Object, e As System.Windows.RoutedEventArgs) Handles Me.Loaded

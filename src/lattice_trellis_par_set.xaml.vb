@@ -36,7 +36,7 @@ Public Class lattice_trellis_par_set
             ' DirectCast throws InvalidCastException if the application's main window is not a
             ' MainWindow, so F1 works only inside that host.
             Dim f = DirectCast(Application.Current.MainWindow, MainWindow)
-            f.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            f.myRHelp.GetFunctionHelpOut("lattice", "trellis.par.set")
         End If
     End Sub
 

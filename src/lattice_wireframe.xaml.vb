@@ -32,7 +32,7 @@ Partial Public Class lattice_wireframe
             ' F1 leaves the dialog open. CType throws if the application's main window is not a
             ' MainWindow.
             Dim f = CType(Application.Current.MainWindow, MainWindow)
-            f.myRHelp.GetFunctionHelpOut("lattice", "barchart")
+            f.myRHelp.GetFunctionHelpOut("lattice", "wireframe")
         End If
     End Sub
 

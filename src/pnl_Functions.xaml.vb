@@ -57,6 +57,7 @@ Public Class pnl_Functions
                 ObjFun = New R_Functions(FUNCfields(1), FUNCfields(0), FUNCfields(2), FUNCfields(4), CBool(FUNCfields(3)))
                 My.Application.R_Func.Add(ObjFun)
             Loop
+            reader.Close()
 
 
             '*****************************************
@@ -75,6 +76,7 @@ Public Class pnl_Functions
                     ObjPac = New R_Packages(PACfields(0), PACfields(1), PACfields(2), PACfields(3), PACfields(4), PACfields(5))
                     My.Application.R_Pac.Add(ObjPac)
                 Loop
+                reader.Close()
 
                 lbl_Functions.Content = My.Application.R_Func.Count
                 lbl_Packages.Content = My.Application.R_Pac.Count
