@@ -14,6 +14,10 @@ Class Application
     ''' errors for it.
     ''' </summary>
     Public LastDirs As New List(Of LastDirs)
+    ''' <summary>
+    ''' The folder of R's executable that VBRClientExtensions.Start starts; empty means R on the PATH.
+    ''' </summary>
+    Public RDirectory As String
 
     Private Sub Application_Startup(sender As Object,
                                 e As System.Windows.StartupEventArgs) Handles Me.Startup
