@@ -21,120 +21,6 @@ Partial Public Class MainWindow
     Public ActiveCodeEditor As CodeEditor
     Public ActiveFasterConsole As FasterConsole
 
-    Friend WithEvents RibbonWindow As MainWindow
-
-    Friend WithEvents LayoutRoot As System.Windows.Controls.Grid
-
-    Friend WithEvents Ribbon As Microsoft.Windows.Controls.Ribbon.Ribbon
-
-    Friend WithEvents rb_Code_Open As Microsoft.Windows.Controls.Ribbon.RibbonApplicationMenuItem
-
-    Friend WithEvents rb_Code_Save As Microsoft.Windows.Controls.Ribbon.RibbonApplicationMenuItem
-
-    Friend WithEvents rb_Code_SaveAs As Microsoft.Windows.Controls.Ribbon.RibbonApplicationMenuItem
-
-    Friend WithEvents rb_Properties As Microsoft.Windows.Controls.Ribbon.RibbonApplicationMenuItem
-
-    Friend WithEvents rb_ReloadRFunctions As Microsoft.Windows.Controls.Ribbon.RibbonApplicationMenuItem
-
-    Friend WithEvents rb_ShowLicense As Microsoft.Windows.Controls.Ribbon.RibbonApplicationMenuItem
-
-    Friend WithEvents rb_RegisterLicense As Microsoft.Windows.Controls.Ribbon.RibbonApplicationMenuItem
-
-    Friend WithEvents About As Microsoft.Windows.Controls.Ribbon.RibbonApplicationMenuItem
-
-    Friend WithEvents ObmeVikOnline As Microsoft.Windows.Controls.Ribbon.RibbonApplicationMenuItem
-
-    Friend WithEvents EndProgram As Microsoft.Windows.Controls.Ribbon.RibbonButton
-
-    Friend WithEvents stk_LastDirs As System.Windows.Controls.ItemsControl
-
-    Friend WithEvents r_tbs_Data As Microsoft.Windows.Controls.Ribbon.RibbonContextualTabGroup
-
-    Friend WithEvents r_tbs_Graphics As Microsoft.Windows.Controls.Ribbon.RibbonContextualTabGroup
-
-    Friend WithEvents r_tbs_Statistics As Microsoft.Windows.Controls.Ribbon.RibbonContextualTabGroup
-
-    Friend WithEvents r_tbs_Spatial As Microsoft.Windows.Controls.Ribbon.RibbonContextualTabGroup
-
-    Friend WithEvents HomeTab As Microsoft.Windows.Controls.Ribbon.RibbonTab
-
-    Friend WithEvents r_apps_galery As Microsoft.Windows.Controls.Ribbon.RibbonGallery
-
-    Friend WithEvents RibbonButton1 As Microsoft.Windows.Controls.Ribbon.RibbonButton
-
-    Friend WithEvents rb_RunCode As Microsoft.Windows.Controls.Ribbon.RibbonButton
-
-    Friend WithEvents edt_FoldSelected As Microsoft.Windows.Controls.Ribbon.RibbonButton
-
-    Friend WithEvents edt_CollapseAll As Microsoft.Windows.Controls.Ribbon.RibbonButton
-
-    Friend WithEvents edt_ExpandAll As Microsoft.Windows.Controls.Ribbon.RibbonButton
-
-    Friend WithEvents edt_AddBookmark As Microsoft.Windows.Controls.Ribbon.RibbonButton
-
-    Friend WithEvents edt_RemoveBookmark As Microsoft.Windows.Controls.Ribbon.RibbonButton
-
-    Friend WithEvents edt_BookmarkPrevious As Microsoft.Windows.Controls.Ribbon.RibbonButton
-
-    Friend WithEvents edt_BookmarkNext As Microsoft.Windows.Controls.Ribbon.RibbonButton
-
-    Friend WithEvents edt_GoTo As Microsoft.Windows.Controls.Ribbon.RibbonButton
-
-    Friend WithEvents edt_Undo As Microsoft.Windows.Controls.Ribbon.RibbonButton
-
-    Friend WithEvents edt_Redo As Microsoft.Windows.Controls.Ribbon.RibbonButton
-
-    Friend WithEvents edt_Find As Microsoft.Windows.Controls.Ribbon.RibbonMenuItem
-
-    Friend WithEvents edt_Replace As Microsoft.Windows.Controls.Ribbon.RibbonMenuItem
-
-    Friend WithEvents edt_Print As Microsoft.Windows.Controls.Ribbon.RibbonButton
-
-    Friend WithEvents code_Hotkeys As Microsoft.Windows.Controls.Ribbon.RibbonButton
-
-    Friend WithEvents edt_ZoomIn As Microsoft.Windows.Controls.Ribbon.RibbonButton
-
-    Friend WithEvents edt_ZoomOut As Microsoft.Windows.Controls.Ribbon.RibbonButton
-
-    Friend WithEvents rb_PackegesPanels As Microsoft.Windows.Controls.Ribbon.RibbonButton
-
-    Friend WithEvents rb_RHelpPanels As Microsoft.Windows.Controls.Ribbon.RibbonButton
-
-    Friend WithEvents rb_ObjectsBrowserPanels As Microsoft.Windows.Controls.Ribbon.RibbonButton
-
-    Friend WithEvents rb_Panel_Computer As Microsoft.Windows.Controls.Ribbon.RibbonButton
-
-    Friend WithEvents rb_Panel_WorkDir As Microsoft.Windows.Controls.Ribbon.RibbonButton
-
-    Friend WithEvents rb_Panel_Functions As Microsoft.Windows.Controls.Ribbon.RibbonButton
-
-    Friend WithEvents myDockPanel As AvalonDock.DockingManager
-
-    Friend WithEvents wndProject As AvalonDock.DockableContent
-
-    Friend WithEvents wndWorkDir As AvalonDock.DockableContent
-
-    Friend WithEvents WorkDir As pnl_WorkDir
-
-    Friend WithEvents LavyDock As AvalonDock.DockablePane
-
-    Friend WithEvents wndFunctions As AvalonDock.DockableContent
-
-    Friend WithEvents myPanelFunctions As pnl_Functions
-
-    Friend WithEvents CodeArea As AvalonDock.DocumentPane
-
-    Friend WithEvents ConsoleArea As AvalonDock.DockablePane
-
-    Friend WithEvents wndObjectBrowser As AvalonDock.DockableContent
-
-    Friend WithEvents myObjectBrowser As ObjectsBrowser
-
-    Friend WithEvents wndRHelp As AvalonDock.DockableContent
-
-    Friend WithEvents myRHelp As pnl_Help
-
     Public Sub New()
 
         InitializeComponent()
@@ -657,5 +543,195 @@ Partial Public Class MainWindow
         Me.ActiveCodeEditor.expand_All()
 
     End Sub
+
+    ''' <summary>
+    ''' Opens the dialog of a function of graphics, grDevices, lattice, ggplot2 or RColorBrewer and
+    ''' inserts the R code it returns into the active code editor.
+    ''' </summary>
+    Public Sub ShowMyDialog(ByVal Library As String, ByVal Command As String, ByVal Args As String, ByVal FunctionToo As Boolean)
+        Dim Ret As String = Nothing
+        Select Case Library
+            Case "graphics"
+                Ret = GetFun_graphic(Command, Args, FunctionToo)
+            Case "grDevices"
+                Ret = GetFun_grDevices(Command, Args, FunctionToo)
+            Case "lattice"
+                Ret = GetFun_lattice(Command, Args, FunctionToo)
+            Case "ggplot2"
+                Ret = GetFun_ggplot2(Command, Args, FunctionToo)
+            Case "RColorBrewer"
+                Ret = GetFun_RColorBrewer(Command, Args, FunctionToo)
+        End Select
+        If Not IsNothing(Ret) And Not IsNothing(ActiveCodeEditor) Then
+            ActiveCodeEditor.myeditor.InsertText(Ret)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Sends the selected code of the active editor, or the copied text when nothing is selected,
+    ''' to the active FasteR console and focuses it.
+    ''' </summary>
+    Public Sub rb_RunCode_Click()
+        If IsNothing(ActiveFasterConsole) Then
+            Exit Sub
+        End If
+        Dim Code As String = ""
+        If Not IsNothing(ActiveCodeEditor) Then
+            Code = ActiveCodeEditor.myeditor.Selection.Text
+        End If
+        If Code = "" Then
+            Code = Clipboard.GetText()
+        End If
+        ActiveFasterConsole.RunCode(Code)
+        ActiveFasterConsole.Focus()
+        ActiveFasterConsole.myeditor.Focus()
+    End Sub
+
+    Private Sub rb_ShowLicense_Click()
+        Dim myDoc = New AvalonDock.DocumentContent
+        myDoc.Title = "License"
+        myDoc.Tag = "License"
+        myDoc.Content = New LicenseInfo
+        myDoc.Show(myDockPanel)
+    End Sub
+
+    ''' <summary>
+    ''' Stores the licence code the user enters and reloads the licence page with it.
+    ''' </summary>
+    Private Sub rb_RegisterLicense_Click()
+        Dim Code As String = InputBox("License code:", "Register license", My.Application.Faster_Settings.LicenseCode)
+        If Code = "" Then
+            Exit Sub
+        End If
+        My.Application.Faster_Settings.LicenseCode = Code
+        For i As Integer = 0 To myDockPanel.Documents.Count - 1
+            Dim myLicense As LicenseInfo = TryCast(myDockPanel.Documents(i).Content, LicenseInfo)
+            If Not IsNothing(myLicense) Then
+                myLicense.Nacitaj()
+                myDockPanel.Documents(i).Show(myDockPanel)
+                Exit Sub
+            End If
+        Next
+        rb_ShowLicense_Click()
+    End Sub
+
+    Private Sub rb_Code_Open_Click()
+        Dim openFile As New System.Windows.Forms.OpenFileDialog
+        openFile.Filter = "R Script File (*.r)|*.r|Text file (*.txt)|*.txt|All files (*.*)|*.*"
+        openFile.Title = "Open Document"
+        If openFile.ShowDialog() = Forms.DialogResult.OK Then
+            RibbonButton1_Click_1()
+            ActiveCodeEditor.FileName = openFile.FileName
+            ActiveCodeEditor.myeditor.AppendText(File.ReadAllText(openFile.FileName))
+            CType(ActiveCodeEditor.Parent, AvalonDock.DocumentContent).Title = Path.GetFileNameWithoutExtension(openFile.FileName)
+        End If
+    End Sub
+
+    Private Sub rb_Code_Save_Click()
+        If Not IsNothing(ActiveCodeEditor) Then
+            ActiveCodeEditor.Save()
+        End If
+    End Sub
+
+    Private Sub rb_Code_SaveAs_Click()
+        If Not IsNothing(ActiveCodeEditor) Then
+            ActiveCodeEditor.SaveAs()
+        End If
+    End Sub
+
+    Private Sub rb_Properties_Click()
+        Dim wnd As New FasterProperties
+        wnd.Owner = Me
+        wnd.ShowDialog()
+    End Sub
+
+    Private Sub About_Click()
+        Dim wnd As New About
+        wnd.Owner = Me
+        wnd.ShowDialog()
+    End Sub
+
+    Private Sub EndProgram_Click()
+        Me.Close()
+    End Sub
+
+    Private Sub rb_Panel_Computer_Click()
+        Me.wndProject.Show()
+    End Sub
+
+    Private Sub rb_Panel_WorkDir_Click()
+        Me.wndWorkDir.Show()
+    End Sub
+
+    Private Sub rb_Panel_Functions_Click()
+        Me.wndFunctions.Show()
+    End Sub
+
+    Private Sub rb_RHelpPanels_Click()
+        Me.wndRHelp.Show()
+    End Sub
+
+    ''' <summary>
+    ''' A recent directory chosen in the main menu is listed in the working directory panel.
+    ''' </summary>
+    Private Sub LastDir_Click(sender As Object, e As RoutedEventArgs)
+        Me.WorkDir.SelectedDirectory = CType(CType(sender, FrameworkElement).DataContext, LastDirs).Dir
+        Me.WorkDir.Refresh()
+        Me.wndWorkDir.Show()
+    End Sub
+
+    Private Sub LoadTab_Graphics()
+        LoadTab("graphics")
+    End Sub
+
+    Private Sub LoadTab_grDevices()
+        LoadTab("grDevices")
+    End Sub
+
+    Private Sub LoadTab_lattice()
+        LoadTab("lattice")
+    End Sub
+
+    Private Sub LoadTab_RColorBrewer()
+        LoadTab("RColorBrewer")
+    End Sub
+
+    ''' <summary>
+    ''' Adds a ribbon tab tagged with the package name, in the Graphics group: the package's
+    ''' require/install/update/detach commands and a button per function with a dialog, as listed
+    ''' in RFun\fun.txt.
+    ''' </summary>
+    Private Sub LoadTab(ByVal Package As String)
+        Dim myTab As New RibbonTab
+        myTab.Header = Package
+        myTab.Tag = Package
+        myTab.ContextualTabGroupHeader = r_tbs_Graphics.Header
+
+        Dim myGroup As New RibbonGroup
+        myGroup.Header = "Package"
+        For Each Command As String In {"my_Require", "my_Install", "my_Update", "my_Detach"}
+            myGroup.Items.Add(NewTabButton(Package, Command, Command.Substring(3)))
+        Next
+        myTab.Items.Add(myGroup)
+
+        myGroup = New RibbonGroup
+        myGroup.Header = "Functions"
+        For Each Line As String In File.ReadAllLines(My.Application.Info.DirectoryPath & "\RFun\fun.txt")
+            Dim Fields() As String = Line.Split(vbTab)
+            If Fields(0) = Package Then
+                myGroup.Items.Add(NewTabButton(Package, Fields(1), Fields(1)))
+            End If
+        Next
+        myTab.Items.Add(myGroup)
+
+        Ribbon.Items.Add(myTab)
+    End Sub
+
+    Private Function NewTabButton(ByVal Package As String, ByVal Command As String, ByVal Label As String) As RibbonButton
+        Dim myButton As New RibbonButton
+        myButton.Label = Label
+        AddHandler myButton.Click, Sub() ShowMyDialog(Package, Command, "", True)
+        Return myButton
+    End Function
 
 End Class
