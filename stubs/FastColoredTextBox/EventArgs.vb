@@ -3,7 +3,7 @@
 ''' <summary>Carries the lines a text change touched.</summary>
 Public Class TextChangedEventArgs : Inherits EventArgs
     Public ReadOnly Property ChangedRange As Range
-    Public Sub New(changedRange As Range)
+    Friend Sub New(changedRange As Range)
         Me.ChangedRange = changedRange
     End Sub
 End Class
@@ -14,7 +14,7 @@ Public Class ToolTipNeededEventArgs : Inherits EventArgs
     Public ReadOnly Property Place As Place
     Public Property ToolTipTitle As String = ""
     Public Property ToolTipText As String = ""
-    Public Sub New(place As Place, hoveredWord As String)
+    Friend Sub New(place As Place, hoveredWord As String)
         Me.Place = place
         Me.HoveredWord = hoveredWord
     End Sub
