@@ -623,7 +623,7 @@ Partial Public Class MainWindow
             RibbonButton1_Click_1()
             ActiveCodeEditor.FileName = openFile.FileName
             ActiveCodeEditor.myeditor.AppendText(File.ReadAllText(openFile.FileName))
-            CType(ActiveCodeEditor.Parent, AvalonDock.DocumentContent).Title = Path.GetFileNameWithoutExtension(openFile.FileName)
+            CType(ActiveCodeEditor.Parent, AvalonDock.DocumentContent).Title = System.IO.Path.GetFileNameWithoutExtension(openFile.FileName)
         End If
     End Sub
 
