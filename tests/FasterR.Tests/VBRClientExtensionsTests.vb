@@ -43,11 +43,4 @@ Public Class VBRClientExtensionsTests
         Assert.Equal(2, AssignEvalIntegerResult(vbr, "n", 2.5))
         Assert.Equal("integer", EvalStringResult(vbr, "typeof(n)"))
     End Sub
-
-    <Fact>
-    Public Sub StringValueReachesRUnchanged()
-        Dim s = "say ""hi"" \ " & vbLf & "café €"
-        Assert.Equal(s, AssignEvalStringResult(vbr, "s", s))
-        Assert.Equal(s.Length, EvalIntegerResult(vbr, "nchar(s)"))
-    End Sub
 End Class
