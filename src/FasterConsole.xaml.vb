@@ -748,7 +748,7 @@ Public Class FasterConsole
             StreamInput(vbCrLf)
             ' Prints a line such as [1] "hlp_fsrt:  <port>". The double space appears because
             ' paste adds a space after text that already ends in one.
-            StreamInput("fstr_Port <- function() {print(paste (""hlp_fsrt: "", tools:::httpdPort))}" & vbCrLf)
+            StreamInput("fstr_Port <- function() {print(paste (""hlp_fsrt: "", tools:::httpdPort()))}" & vbCrLf)
             StreamInput(vbCrLf)
 
         Else
