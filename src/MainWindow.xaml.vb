@@ -563,6 +563,11 @@ Partial Public Class MainWindow
                 Ret = GetFun_RColorBrewer(Command, Args, FunctionToo)
         End Select
         If Not IsNothing(Ret) And Not IsNothing(ActiveCodeEditor) Then
+            ' On the F5 path a whole expression, not an argument list, replaces the typed name left of the caret.
+            If Not FunctionToo And Not Ret.StartsWith("(") Then
+                Dim caret As FastColoredTextBoxNS.Place = ActiveCodeEditor.myeditor.Selection.Start
+                ActiveCodeEditor.myeditor.Selection = New FastColoredTextBoxNS.Range(ActiveCodeEditor.myeditor, New FastColoredTextBoxNS.Place(caret.iChar - Command.Length, caret.iLine), caret)
+            End If
             ActiveCodeEditor.myeditor.InsertText(Ret)
         End If
     End Sub

@@ -93,10 +93,14 @@ Public Class FastColoredTextBox : Inherits UserControl
         End Set
     End Property
 
-    Public ReadOnly Property Selection As Range
+    ''' <summary>The selected span; setting it selects the given range.</summary>
+    Public Property Selection As Range
         Get
             Return New Global.FastColoredTextBoxNS.Range(Me, ToPlace(rtb.SelectionStart), ToPlace(rtb.SelectionStart + rtb.SelectionLength))
         End Get
+        Set(value As Range)
+            rtb.Select(ToIndex(value.Start), ToIndex(value.End) - ToIndex(value.Start))
+        End Set
     End Property
 
     Public ReadOnly Property Range As Range

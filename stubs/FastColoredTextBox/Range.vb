@@ -5,7 +5,7 @@ Imports System.Text.RegularExpressions
 Public Structure Place
     Public iLine As Integer
     Public iChar As Integer
-    Friend Sub New(iChar As Integer, iLine As Integer)
+    Public Sub New(iChar As Integer, iLine As Integer)
         Me.iChar = iChar
         Me.iLine = iLine
     End Sub
@@ -17,7 +17,7 @@ Public Class Range
     Public ReadOnly Property Start As Place
     Public ReadOnly Property [End] As Place
 
-    Friend Sub New(tb As FastColoredTextBox, start As Place, [end] As Place)
+    Public Sub New(tb As FastColoredTextBox, start As Place, [end] As Place)
         Me.tb = tb
         Me.Start = start
         Me.End = [end]
