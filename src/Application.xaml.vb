@@ -28,26 +28,32 @@ Class Application
             If IO.File.Exists(My.Application.Info.DirectoryPath + "\WDirs.fstr") Then
                 ' The check uses "WDirs" and this line uses "Wdirs". Windows file names ignore
                 ' case, so both name the same file.
-                Dim myStream As IO.Stream = New IO.FileStream(My.Application.Info.DirectoryPath + "\Wdirs.fstr", IO.FileMode.Open)
-                Dim b As New Runtime.Serialization.Formatters.Binary.BinaryFormatter
+                Using myStream As IO.Stream = New IO.FileStream(My.Application.Info.DirectoryPath + "\Wdirs.fstr", IO.FileMode.Open)
+                    Dim b As New Runtime.Serialization.Formatters.Binary.BinaryFormatter
 
-                Me.LastDirs = CType(b.Deserialize(myStream), List(Of LastDirs))
-                myStream.Close()
+                    Me.LastDirs = CType(b.Deserialize(myStream), List(Of LastDirs))
+                End Using
             End If
         Catch ex As Exception
         End Try
         '' load Settings
+        Dim settingsLoaded As Boolean = False
         If IO.File.Exists(My.Application.Info.DirectoryPath + "\Properties.fstr") Then
-            ' This load has no Try, so an unreadable or mismatched Properties.fstr raises an
-            ' exception out of Startup.
-            Dim myStream As IO.Stream = New IO.FileStream(My.Application.Info.DirectoryPath + "\Properties.fstr", IO.FileMode.Open)
-            Dim b As New Runtime.Serialization.Formatters.Binary.BinaryFormatter
+            ' An unreadable or mismatched Properties.fstr is ignored, and the defaults below
+            ' are used instead.
+            Try
+                Using myStream As IO.Stream = New IO.FileStream(My.Application.Info.DirectoryPath + "\Properties.fstr", IO.FileMode.Open)
+                    Dim b As New Runtime.Serialization.Formatters.Binary.BinaryFormatter
 
-            ' A saved file replaces the whole object, so defaults added in the Else branch never
-            ' reach users who already have a saved file.
-            Faster_Settings = CType(b.Deserialize(myStream), FasteR_Settings)
-            myStream.Close()
-        Else
+                    ' A saved file replaces the whole object, so defaults set below never
+                    ' reach users who already have a saved file.
+                    Faster_Settings = CType(b.Deserialize(myStream), FasteR_Settings)
+                End Using
+                settingsLoaded = True
+            Catch ex As Exception
+            End Try
+        End If
+        If Not settingsLoaded Then
             Faster_Settings.RibbonVisibility = True
             Faster_Settings.Panels_Computer = True
             Faster_Settings.Panels_FasteRConsole = True
