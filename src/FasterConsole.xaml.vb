@@ -134,7 +134,10 @@ Public Class FasterConsole
                 ' The single "> " prefix marks output. The Output style matches lines starting
                 ' with ">", and pressing Enter on such a line sends an empty line instead of
                 ' resending the output.
-                Me.myeditor.InsertText("> " + Text + vbCrLf, True)
+                ' The reader threads call this, so the editor is changed on its own thread.
+                ' BeginInvoke lets the reader go on, so the marker lines above still arrive while
+                ' a caller waits for them on that thread.
+                Me.Dispatcher.BeginInvoke(New Action(Sub() Me.myeditor.InsertText("> " + Text + vbCrLf, True)))
             End If
 
         Catch ex As Exception
@@ -552,13 +555,12 @@ Public Class FasterConsole
         iChar = e.Place.iChar
         sss = myeditor.GetLine(iLine).Text.ToString
 
-        ' -1 means no word character was found on that side. A place on the first letter of a
-        ' word, or just after its last letter, leaves one side at -1, and then only the hovered
-        ' word is shown.
+        ' -1 means no word character was found on that side. A place just after the last letter
+        ' of a word leaves one side at -1, and then only the hovered word is shown.
         myChar = -1
         ChPos = -1
         mustBreak = False
-        For i = iChar To 1 Step -1
+        For i = Math.Min(iChar + 1, sss.Length) To 1 Step -1
 
             strToHide = sss.Substring(i - 1, 1)
             mustBreak = False
