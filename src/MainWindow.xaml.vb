@@ -159,15 +159,19 @@ Partial Public Class MainWindow
                 ' Every matching process is killed, including R sessions started outside this
                 ' program.
                 For Each myProcess As Process In Processes
-                    If (myProcess.ProcessName = "Rterm") Then
-                        myProcess.Kill()
-                    End If
-                    If (myProcess.ProcessName = "R") Then
-                        myProcess.Kill()
-                    End If
-                    If (myProcess.ProcessName = "Rgui") Then
-                        myProcess.Kill()
-                    End If
+                    Try
+                        If (myProcess.ProcessName = "Rterm") Then
+                            myProcess.Kill()
+                        End If
+                        If (myProcess.ProcessName = "R") Then
+                            myProcess.Kill()
+                        End If
+                        If (myProcess.ProcessName = "Rgui") Then
+                            myProcess.Kill()
+                        End If
+                    Catch ex As InvalidOperationException
+                    Catch ex As System.ComponentModel.Win32Exception
+                    End Try
 
                 Next
             ElseIf killResponse = MessageBoxResult.Cancel Then
