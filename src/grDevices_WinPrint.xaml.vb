@@ -73,9 +73,9 @@ Partial Public Class grDevices_WinPrint
             If txt.Length = 1 Then
                 ' The printer name is an R string, so it is wrapped in double quotes. The other
                 ' text fields go in unquoted.
-                txt = txt & "printer=" & Chr(34) & cb_printer.SelectedItem.ToString & Chr(34)
+                txt = txt & "printer=" & Chr(34) & cb_printer.SelectedItem.ToString.Replace("\", "\\").Replace(Chr(34), "\" & Chr(34)) & Chr(34)
             Else
-                txt = txt & ", printer=" & Chr(34) & cb_printer.SelectedItem.ToString & Chr(34)
+                txt = txt & ", printer=" & Chr(34) & cb_printer.SelectedItem.ToString.Replace("\", "\\").Replace(Chr(34), "\" & Chr(34)) & Chr(34)
             End If
         End If
 
