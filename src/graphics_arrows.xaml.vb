@@ -49,8 +49,8 @@ Public Class graphics_arrows
         ' Length 1 means only "(" is present, so the next argument goes in without a leading
         ' comma. With every field empty the result is "()".
         Dim s As String = "("
-        ' x0 and y0 are written without names, so R matches them by position. x0 must be added
-        ' before y0, e.g. 1 and 2 give "(1, 2".
+        ' x0 is written without a name, and so is y0 when x0 is present, so R matches them by
+        ' position. x0 must be added before y0, e.g. 1 and 2 give "(1, 2".
         If txt_x0.Text <> "" Then
             If s.Length = 1 Then
                 s = s & txt_x0.Text
@@ -60,7 +60,7 @@ Public Class graphics_arrows
         End If
         If txt_y0.Text <> "" Then
             If s.Length = 1 Then
-                s = s & txt_y0.Text
+                s = s & "y0=" & txt_y0.Text
             Else
                 s = s & ", " & txt_y0.Text
             End If
