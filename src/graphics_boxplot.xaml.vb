@@ -83,7 +83,7 @@ Public Class graphics_boxplot
             If ret_string.Length = 1 Then
                 ret_string = ret_string + txt_x.Text
             Else
-                ret_string = "(" + txt_x.Text
+                ret_string = ret_string + ", " + txt_x.Text
             End If
         End If
         If Not txt_range.Text = "" Then
