@@ -33,17 +33,17 @@ Public Class grDevices_dev_size
     End Sub
 
     ''' <summary>
-    ''' Index 0 "(default)" adds nothing, so the result is "()"; index 2 gives (native ="cm").
+    ''' Index 0 "(default)" adds nothing, so the result is "()"; index 2 gives (units ="cm").
     ''' </summary>
     Private Sub Button2_Click(sender As Object, e As RoutedEventArgs) Handles Button2.Click
         Dim code As String = "("
 
         If cb_units.SelectedIndex = 1 Then
-            code &= "native =""in"""
+            code &= "units =""in"""
         ElseIf cb_units.SelectedIndex = 2 Then
-            code &= "native =""cm"""
+            code &= "units =""cm"""
         ElseIf cb_units.SelectedIndex = 3 Then
-            code &= "native =""px"""
+            code &= "units =""px"""
         End If
 
 
