@@ -67,7 +67,7 @@ Public Class lattice_panel_axis
         If cb_side.SelectedIndex > 0 Then
             If rcode.Length = 1 Then
                 If cb_side.SelectedIndex = 1 Then
-                    ' side is the only argument whose value is wrapped in quotes here.
+                    ' side and which.half are the only arguments whose values are quoted here.
                     rcode = rcode & "side=""bottom"""
                 ElseIf cb_side.SelectedIndex = 2 Then
                     rcode = rcode & "side=""left"""
@@ -200,15 +200,15 @@ Public Class lattice_panel_axis
         If cb_which_half.SelectedIndex > 0 Then
             If rcode.Length = 1 Then
                 If cb_which_half.SelectedIndex = 1 Then
-                    rcode = rcode & "which.half=FALSE"
+                    rcode = rcode & "which.half=""lower"""
                 ElseIf cb_which_half.SelectedIndex = 2 Then
-                    rcode = rcode & "which.half=TRUE"
+                    rcode = rcode & "which.half=""upper"""
                 End If
             Else
                 If cb_which_half.SelectedIndex = 1 Then
-                    rcode = rcode & ", which.half=FALSE"
+                    rcode = rcode & ", which.half=""lower"""
                 ElseIf cb_which_half.SelectedIndex = 2 Then
-                    rcode = rcode & ", which.half=TRUE"
+                    rcode = rcode & ", which.half=""upper"""
                 End If
             End If
         End If
