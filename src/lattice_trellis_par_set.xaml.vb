@@ -574,7 +574,7 @@ Public Class lattice_trellis_par_set
 
         If Not txt_axis__components_left_pad.Text = "" Then
             If R_Code.Length <> 0 Then R_Code &= vbNewLine
-            R_Code &= "trellis.par.set(""axis.components"", list(left = list(pad=" & txt_axis__components_left_pad.Text & ")))"
+            R_Code &= "trellis.par.set(""axis.components"", list(left = list(pad2=" & txt_axis__components_left_pad.Text & ")))"
         End If
 
         If Not txt_axis__components_top_tck.Text = "" Then
@@ -771,7 +771,7 @@ Public Class lattice_trellis_par_set
 
         If Not txt_layout__widths_axis_right1.Text = "" Then
             If R_Code.Length <> 0 Then R_Code &= vbNewLine
-            R_Code &= "trellis.par.set(""layout.widths"", list(axis.right1=" & txt_layout__widths_axis_right1.Text & "))"
+            R_Code &= "trellis.par.set(""layout.widths"", list(axis.right=" & txt_layout__widths_axis_right1.Text & "))"
         End If
 
         If Not txt_layout__widths_axis_key_padding.Text = "" Then
