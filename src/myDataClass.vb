@@ -292,6 +292,9 @@ Public Class myDataClass
             End Set
         End Property
 
+        Sub New()
+        End Sub
+
         ''' <summary>
         ''' Name comes first and Directory second. Both are strings, so a swap still compiles.
         ''' </summary>
@@ -315,6 +318,9 @@ Public Class myDataClass
                 m_Package = value
             End Set
         End Property
+
+        Sub New()
+        End Sub
 
         Sub New(ByVal Package As String)
             m_Package = Package
