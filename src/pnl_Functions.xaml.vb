@@ -39,25 +39,28 @@ Public Class pnl_Functions
         '*****************************************
         If File.Exists(My.Application.Info.DirectoryPath & "\fun_All.txt") Then
             reader = New StreamReader(My.Application.Info.DirectoryPath & "\fun_All.txt")
-            '// skip file header
-            reader.ReadLine()
-            Do
-                lineFunc = reader.ReadLine
-                If lineFunc Is Nothing Then Exit Do
-                FUNCfields = lineFunc.Split(ControlChars.Tab)
-                '// Fix null strings - IE missing functions defaults to NA.
-                If (FUNCfields(2) = "NA") Then FUNCfields(2) = "()" '// Fix missing parameters
-                If (FUNCfields(4) = "NA") Then FUNCfields(4) = "" '// Fix missing functions calls
-                ' This must run before the CBool below. CBool throws InvalidCastException on "NA",
-                ' while "True", "False" and numeric text convert.
-                If (FUNCfields(3) = "NA") Then FUNCfields(3) = "False"
-                ' Column 1 is passed before column 0, and column 4 before column 3, so the
-                ' constructor order is not the file's column order. Every data line needs at least
-                ' five tab-separated fields, or the indexing throws IndexOutOfRangeException.
-                ObjFun = New R_Functions(FUNCfields(1), FUNCfields(0), FUNCfields(2), FUNCfields(4), CBool(FUNCfields(3)))
-                My.Application.R_Func.Add(ObjFun)
-            Loop
-            reader.Close()
+            Try
+                '// skip file header
+                reader.ReadLine()
+                Do
+                    lineFunc = reader.ReadLine
+                    If lineFunc Is Nothing Then Exit Do
+                    FUNCfields = lineFunc.Split(ControlChars.Tab)
+                    '// Fix null strings - IE missing functions defaults to NA.
+                    If (FUNCfields(2) = "NA") Then FUNCfields(2) = "()" '// Fix missing parameters
+                    If (FUNCfields(4) = "NA") Then FUNCfields(4) = "" '// Fix missing functions calls
+                    ' This must run before the CBool below. CBool throws InvalidCastException on "NA",
+                    ' while "True", "False" and numeric text convert.
+                    If (FUNCfields(3) = "NA") Then FUNCfields(3) = "False"
+                    ' Column 1 is passed before column 0, and column 4 before column 3, so the
+                    ' constructor order is not the file's column order. Every data line needs at least
+                    ' five tab-separated fields, or the indexing throws IndexOutOfRangeException.
+                    ObjFun = New R_Functions(FUNCfields(1), FUNCfields(0), FUNCfields(2), FUNCfields(4), CBool(FUNCfields(3)))
+                    My.Application.R_Func.Add(ObjFun)
+                Loop
+            Finally
+                reader.Close()
+            End Try
 
 
             '*****************************************
@@ -65,18 +68,21 @@ Public Class pnl_Functions
             '*****************************************
             If File.Exists(My.Application.Info.DirectoryPath & "\pkg_All.txt") Then
                 reader = New StreamReader(My.Application.Info.DirectoryPath & "\pkg_All.txt")
-                '// skip file header
-                reader.ReadLine()
-                Do
-                    linePac = reader.ReadLine
-                    If linePac Is Nothing Then Exit Do
-                    PACfields = linePac.Split(ControlChars.Tab)
-                    ' Every package line needs at least six tab-separated fields, or the indexing
-                    ' throws IndexOutOfRangeException.
-                    ObjPac = New R_Packages(PACfields(0), PACfields(1), PACfields(2), PACfields(3), PACfields(4), PACfields(5))
-                    My.Application.R_Pac.Add(ObjPac)
-                Loop
-                reader.Close()
+                Try
+                    '// skip file header
+                    reader.ReadLine()
+                    Do
+                        linePac = reader.ReadLine
+                        If linePac Is Nothing Then Exit Do
+                        PACfields = linePac.Split(ControlChars.Tab)
+                        ' Every package line needs at least six tab-separated fields, or the indexing
+                        ' throws IndexOutOfRangeException.
+                        ObjPac = New R_Packages(PACfields(0), PACfields(1), PACfields(2), PACfields(3), PACfields(4), PACfields(5))
+                        My.Application.R_Pac.Add(ObjPac)
+                    Loop
+                Finally
+                    reader.Close()
+                End Try
 
                 lbl_Functions.Content = My.Application.R_Func.Count
                 lbl_Packages.Content = My.Application.R_Pac.Count
@@ -230,6 +236,7 @@ Public Class pnl_Functions
         ' This uses the selected item rather than the sender, so the same code serves the Enter
         ' key and a double-click on a function node.
         Dim myParent As TreeViewItem = CType(tre_Functions.SelectedItem, TreeViewItem)
+        If IsNothing(myParent) Then Exit Sub
         ' Only function nodes have no children, because an unexpanded package still holds its
         ' placeholder. An expanded package with no functions also has none, and the parent check
         ' below then stops it.
