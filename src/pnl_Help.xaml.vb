@@ -43,7 +43,7 @@ Public Class pnl_Help
 
     Private Sub RestartServer_Click(sender As Object, e As RoutedEventArgs)
         Dim w As MainWindow = Application.Current.MainWindow
-        If w.ActiveFasterConsole.Process_Restart.Visibility = Windows.Visibility.Collapsed Then
+        If Not IsNothing(w.ActiveFasterConsole) AndAlso w.ActiveFasterConsole.Process_Restart.Visibility = Windows.Visibility.Collapsed Then
             If Not IsNothing(w.ActiveFasterConsole) Then
                 w.ActiveFasterConsole.GetHelp()
             End If
@@ -101,7 +101,7 @@ Public Class pnl_Help
     Public Sub GetSearchHelp(SearchPattern As String)
         Try
             If SearchPattern <> "" Then
-                myBrowser.Navigate(IpAdress & ":" & httpdPort & "/doc/html/Search?pattern=" & SearchPattern & "&title=1&keyword=1&alias=1&concept=1")
+                myBrowser.Navigate(IpAdress & ":" & httpdPort & "/doc/html/Search?pattern=" & Uri.EscapeDataString(SearchPattern) & "&title=1&keyword=1&alias=1&concept=1")
             End If
         Catch ex As Exception
 
