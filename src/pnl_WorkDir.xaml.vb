@@ -77,7 +77,7 @@ Partial Public Class pnl_WorkDir
                 ' reattached to make the ListView re-read the rebuilt list.
                 lst_Files.ItemsSource = Nothing
                 lst_Files.ItemsSource = FileList
-                lst_Files.SelectedItem = 0
+                lst_Files.SelectedIndex = 0
 
                 ' Also points the project directory panel's folder picker at this folder. The cast
                 ' requires wndProject to hold a pnl_ProjectDirectory; otherwise the
@@ -103,8 +103,10 @@ Partial Public Class pnl_WorkDir
         Me.Cursor = Cursors.Wait
         Try
             If Not IsNothing(lst_Files.SelectedItems) Then
-                For i As Integer = 0 To lst_Files.SelectedItems.Count - 1
-                    Dim f As FileItem = lst_Files.SelectedItems(i)
+                Dim Selected(lst_Files.SelectedItems.Count - 1) As Object
+                lst_Files.SelectedItems.CopyTo(Selected, 0)
+                For i As Integer = 0 To Selected.Length - 1
+                    Dim f As FileItem = Selected(i)
                     If f.IsDir Then
                         Me.SelectedDirectory = f.Dir & "\" & f.FileName
                         Refresh()
@@ -317,11 +319,10 @@ Partial Public Class pnl_WorkDir
                 If f.IsDir = False Then
                     If File.Exists(f.FileDir) Then
                         'Datei lesen
-                        Dim fileReader = File.OpenText(f.FileDir)
-                        Clipboard.Clear()
-                        Clipboard.SetText(fileReader.ReadToEnd)
-                        fileReader.Close()
-                        fileReader.Dispose()
+                        Using fileReader = File.OpenText(f.FileDir)
+                            Clipboard.Clear()
+                            Clipboard.SetText(fileReader.ReadToEnd)
+                        End Using
                     End If
                 End If
             End If
@@ -370,16 +371,16 @@ Partial Public Class pnl_WorkDir
             Dim f As FileItem = lst_Files.SelectedItems(0)
             If Not IsNothing(f) Then
 
-                Dim newName As String = InputBox("Type the new name of file without the file extension.", "Rename File", Path.GetFileNameWithoutExtension(f.FileDir))
+                Dim newName As String = InputBox("Type the new name of file without the file extension.", "Rename File", If(f.IsDir, f.FileName, Path.GetFileNameWithoutExtension(f.FileDir)))
 
-                ' InputBox returns "" on Cancel, so Cancel renames nothing. The test also rejects
-                ' one-character names such as "a".
-                If Not IsNothing(newName) And newName.Length > 1 Then
+                ' InputBox returns "" on Cancel, so Cancel renames nothing. Any non-empty name,
+                ' including one character such as "a", is accepted.
+                If Not IsNothing(newName) And newName.Length > 0 Then
                     'Rename file
                     If f.IsDir Then
                         ' For a folder the typed text becomes the whole new name. The prefilled
-                        ' text comes through GetFileNameWithoutExtension, so a folder named v1.2
-                        ' is offered as v1.
+                        ' text is the full folder name, so a folder named v1.2 is offered as
+                        ' v1.2.
                         FileIO.FileSystem.RenameDirectory(f.FileDir, newName)
                     Else
                         ' RenameFile takes a bare name, not a path. The original extension is
