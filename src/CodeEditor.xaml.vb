@@ -569,7 +569,7 @@ Public Class CodeEditor : Inherits UserControl
             Dim EndPosition As Integer = -1
             Dim match_char As Boolean = False
             Dim holdstr As String
-            For i As Integer = el To 1 Step -1
+            For i As Integer = Math.Min(el + 1, text.Length) To 1 Step -1
                 holdstr = text.Substring(i - 1, 1)
                 match_char = False
                 Select Case holdstr
@@ -601,9 +601,9 @@ Public Class CodeEditor : Inherits UserControl
                 If Not match_char Then Exit For
                 EndPosition = i
             Next
-            ' Both scans must find a word character. Hovering the first character of a word leaves
-            ' StartPositon at -1, and hovering at the end of the line leaves EndPosition at -1. In
-            ' either case only HoveredWord is shown.
+            ' Both scans must find a word character. Hovering just after the last character of a
+            ' word leaves StartPositon at -1, and hovering at the end of the line leaves EndPosition
+            ' at -1. In either case only HoveredWord is shown.
             If EndPosition > -1 And StartPositon > -1 Then
                 ' StartPositon is a 1-based position and EndPosition a 0-based index, so the
                 ' length is EndPosition - StartPositon + 2. For "a mean(b)" hovered at iChar 4,
