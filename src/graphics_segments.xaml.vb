@@ -45,12 +45,12 @@ Public Class graphics_segments
         ' Below, s.Length = 1 means only "(" is present, so no leading comma is needed.
         Dim s As String = "("
 
-        ' x0 and y0 are passed by position and every later field as name=value. Text is inserted
-        ' exactly as typed, so R strings need their own quotes.
+        ' x0 is passed by position, y0 too when x0 is given, and every later field as name=value.
+        ' Text is inserted exactly as typed, so R strings need their own quotes.
         If txt_x0.Text <> "" Then s &= txt_x0.Text
         If txt_y0.Text <> "" Then
             If s.Length = 1 Then
-                s &= txt_y0.Text
+                s &= "y0=" & txt_y0.Text
             Else
                 s &= ", " & txt_y0.Text
             End If
