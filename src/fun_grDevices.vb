@@ -116,7 +116,7 @@ Module fun_grDevices
                     End If
                 End If
             Case "pictex"
-                Dim MyWin As New rgDevices_pictex
+                Dim MyWin As New grDevices_pictex
                 MyWin.ShowDialog()
                 If MyWin.IsApply Then
                     If FunctionToo Then

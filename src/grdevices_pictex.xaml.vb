@@ -2,7 +2,7 @@ Imports System.Windows
 Imports System.Windows.Controls
 Imports System.Windows.Input
 
-Partial Public Class rgDevices_pictex
+Partial Public Class grDevices_pictex
 
     ''' <summary>
     ''' Set only by OK or Enter; Escape and Cancel leave ReturnCode empty.
