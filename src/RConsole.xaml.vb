@@ -40,7 +40,7 @@ Public Class RConsole
     ByVal cy As Integer, _
     ByVal wFlags As Integer) As Integer
 
-    Public oCurrentGame As Process
+    Public oRguiProcess As Process
 
     Private Sub RConsole_Loaded(sender As Object, e As Windows.RoutedEventArgs) Handles Me.Loaded
         If FirtLoad = True Then
@@ -71,18 +71,18 @@ Public Class RConsole
                 Dim MySI As New ProcessStartInfo(myR)
                 ' R starts without restoring a saved workspace and does not save one on exit.
                 MySI.Arguments = "--no-save --no-restore"
-                oCurrentGame = Process.Start(MySI)
+                oRguiProcess = Process.Start(MySI)
                 ' The main window handle is only valid once Rgui has created its window and is
                 ' idle, which must happen before it is re-parented.
-                oCurrentGame.WaitForInputIdle()
-                SetParent(oCurrentGame.MainWindowHandle, myPnl.Handle)
-                Dim num As Integer = GetWindowLong(oCurrentGame.MainWindowHandle, GWL_STYLE)
+                oRguiProcess.WaitForInputIdle()
+                SetParent(oRguiProcess.MainWindowHandle, myPnl.Handle)
+                Dim num As Integer = GetWindowLong(oRguiProcess.MainWindowHandle, GWL_STYLE)
                 ' Clearing the caption and border bits removes the title bar and frame inside the
                 ' panel.
                 num = num And Not WS_CAPTION And Not WS_BORDER
-                SetWindowLong(oCurrentGame.MainWindowHandle, GWL_STYLE, num)
+                SetWindowLong(oRguiProcess.MainWindowHandle, GWL_STYLE, num)
                 ' SWP_NOZORDER keeps the stacking order, so the insert-after value 0 is ignored.
-                SetWindowPos(oCurrentGame.MainWindowHandle, 0, 0, 0, myPnl.Width, myPnl.Height, SWP_NOZORDER)
+                SetWindowPos(oRguiProcess.MainWindowHandle, 0, 0, 0, myPnl.Width, myPnl.Height, SWP_NOZORDER)
 
                 tmr.Interval = 500
 
@@ -101,8 +101,8 @@ Public Class RConsole
     End Sub
 
     Private Sub myTimer_Tick(sender As Object, e As EventArgs) Handles tmr.Tick
-        If Not IsNothing(oCurrentGame) Then
-            SetWindowPos(oCurrentGame.MainWindowHandle, 0, 0, 0, myPnl.Width, myPnl.Height, SWP_NOZORDER)
+        If Not IsNothing(oRguiProcess) Then
+            SetWindowPos(oRguiProcess.MainWindowHandle, 0, 0, 0, myPnl.Width, myPnl.Height, SWP_NOZORDER)
             tmr.Stop()
         End If
     End Sub
