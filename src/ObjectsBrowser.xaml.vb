@@ -47,7 +47,7 @@ Public Class ObjectsBrowser
                 Dim words2 As New List(Of String)
 
                 For j = 0 To words.Length - 1
-                    If words(j) <> ">" Or words(j) <> "+" Then words2.Add(words(j))
+                    If words(j) <> ">" And words(j) <> "+" Then words2.Add(words(j))
                 Next
 
                 words = words2.ToArray
@@ -73,7 +73,7 @@ Public Class ObjectsBrowser
                 Dim words2 As New List(Of String)
 
                 For j = 0 To words.Length - 1
-                    If words(j) <> ">" Or words(j) <> "+" Then words2.Add(words(j))
+                    If words(j) <> ">" And words(j) <> "+" Then words2.Add(words(j))
                 Next
 
                 words = words2.ToArray
