@@ -100,13 +100,13 @@ Class graphics_contour
         ' method is written.
         If cb_method.SelectedIndex > 0 Then
             If cmd.Length = 1 Then
-                If cb_method.SelectedIndex = 1 Then : cmd &= "method=" & "simple"
-                ElseIf cb_method.SelectedIndex = 2 Then : cmd &= "method=" & "edge"
-                ElseIf cb_method.SelectedIndex = 3 Then : cmd &= "method=" & "flattest" : End If
+                If cb_method.SelectedIndex = 1 Then : cmd &= "method=" & """simple"""
+                ElseIf cb_method.SelectedIndex = 2 Then : cmd &= "method=" & """edge"""
+                ElseIf cb_method.SelectedIndex = 3 Then : cmd &= "method=" & """flattest""" : End If
             Else
-                If cb_method.SelectedIndex = 1 Then : cmd &= ", method=" & "simple"
-                ElseIf cb_method.SelectedIndex = 2 Then : cmd &= ", method=" & "edge"
-                ElseIf cb_method.SelectedIndex = 3 Then : cmd &= ", method=" & "flattest" : End If
+                If cb_method.SelectedIndex = 1 Then : cmd &= ", method=" & """simple"""
+                ElseIf cb_method.SelectedIndex = 2 Then : cmd &= ", method=" & """edge"""
+                ElseIf cb_method.SelectedIndex = 3 Then : cmd &= ", method=" & """flattest""" : End If
             End If
         End If
         If txt_vfont.Text <> "" Then
