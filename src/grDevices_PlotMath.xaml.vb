@@ -78,9 +78,10 @@ Public Class grDevices_PlotMath
 
 
     Private Sub myeditor_TextChanged(sender As Object, e As FastColoredTextBoxNS.TextChangedEventArgs) Handles myeditor.TextChanged
-        ' VB's = treats Nothing and "" as equal, so while fnc is unset or empty, each text change
-        ' only builds the autocomplete menu and returns before any of the styling below.
+        ' VB's = treats Nothing and "" as equal, so the first text change only builds the
+        ' autocomplete menu, once, and returns before any of the styling below.
         If fnc = "" Then
+            fnc = "plotmath"
             NacitajVeci()
             Exit Sub
         End If
@@ -88,9 +89,9 @@ Public Class grDevices_PlotMath
         ' Clearing first keeps styles from before the edit off text that no longer matches any
         ' pattern.
         e.ChangedRange.ClearStyle(New FastColoredTextBoxNS.Style() {})
-        ' Singleline lets .*? cross newlines, and the lazy match stops at the first newline. A #
-        ' on a last line with no newline after it is therefore not styled.
-        e.ChangedRange.SetStyle(CommentStyle, "#(.*?)[\n]", RegexOptions.Singleline)
+        ' Singleline lets .*? cross newlines, and the lazy match stops at the first newline or at
+        ' the end of the range.
+        e.ChangedRange.SetStyle(CommentStyle, "#(.*?)([\n]|$)", RegexOptions.Singleline)
         ' The lazy .*? ends each string at the next quote. With Singleline, a string may run
         ' across lines within the changed range.
         e.ChangedRange.SetStyle(StringStyle, """(.*?)""", RegexOptions.Singleline)
