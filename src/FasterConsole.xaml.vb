@@ -520,7 +520,7 @@ Public Class FasterConsole
         e.ChangedRange.SetFoldingMarkers("{", "}")
         e.ChangedRange.ClearStyle()
 
-        If My.Application.Faster_Settings.Console_Syntax_Comments_IsUsed Then e.ChangedRange.SetStyle(CommentStyle, "#(.*?)[\n]", RegexOptions.Singleline)
+        If My.Application.Faster_Settings.Console_Syntax_Comments_IsUsed Then e.ChangedRange.SetStyle(CommentStyle, "#(.*?)([\n]|$)", RegexOptions.Singleline)
         If My.Application.Faster_Settings.Console_Syntax_Output_IsUsed Then e.ChangedRange.SetStyle(OutPutStyle, "^\>.+", RegexOptions.Singleline)
         If My.Application.Faster_Settings.Console_Syntax_Strings_IsUsed Then e.ChangedRange.SetStyle(StringStyle, Chr(34) & "(.*?)" & Chr(34), RegexOptions.Singleline)
         If My.Application.Faster_Settings.Console_Syntax_Basic_IsUsed Then e.ChangedRange.SetStyle(FunctionStyle2, "[[]|[]]|[(]|[)]|[{]|[}]|[=]|[!]|[%]|[/]|[\]|[|]|[*]|[-]|[,]|[+]|[~]|[:]|[<]|[>]|[@]||[$]|[']|[?]", RegexOptions.Singleline)
