@@ -67,6 +67,12 @@ Public Class CodeEditor : Inherits UserControl
         ' out as 248, 181 and 162.
         myeditor.ChangedLineColor = System.Drawing.Color.FromArgb(&H3B, CType(CType(&HF8, Byte), Integer), CType(CType(&HB5, Byte), Integer), CType(CType(&HA2, Byte), Integer))
 
+        ' Pointing myeditor2 at myeditor makes the lower pane show the same document below the
+        ' splitter.
+        myeditor2.SourceTextBox = myeditor
+        myeditor2.ShowFoldingLines = True
+        myeditor2.ChangedLineColor = System.Drawing.Color.FromArgb(&H3B, CType(CType(&HF8, Byte), Integer), CType(CType(&HB5, Byte), Integer), CType(CType(&HA2, Byte), Integer))
+
         If My.Application.Faster_Settings.Document_AutoCompletion_IsUsed Then
             Dim myfunctions As New List(Of myDataClass.R_Functions)
             myfunctions.AddRange(My.Application.R_Func)
@@ -81,6 +87,8 @@ Public Class CodeEditor : Inherits UserControl
                     Next
                 End If
             End If
+            ' The application-wide list is refilled, so each new editor does not add the functions again.
+            My.Application.R_Autocomplete.Clear()
             If myfunctions.Count > 0 Then
                 For i As Integer = 0 To myfunctions.Count - 1
                     ' Entries go into the application-wide R_Autocomplete list, which both popup
@@ -98,12 +106,6 @@ Public Class CodeEditor : Inherits UserControl
             popupMenu.AutoSize = True
             popupMenu.HoveredColor = System.Drawing.Color.Yellow
             popupMenu.ToolTipDuration = 50000
-            ' Pointing myeditor2 at myeditor makes the lower pane show the same document below the
-            ' splitter. These lines sit inside the autocompletion block, so they run only when
-            ' autocompletion is enabled.
-            myeditor2.SourceTextBox = myeditor
-            myeditor2.ShowFoldingLines = True
-            myeditor2.ChangedLineColor = System.Drawing.Color.FromArgb(&H3B, CType(CType(&HF8, Byte), Integer), CType(CType(&HB5, Byte), Integer), CType(CType(&HA2, Byte), Integer))
             Dim popupMenu2 As New AutocompleteMenu(myeditor2)
             popupMenu2.Items.SetAutocompleteItems(My.Application.R_Autocomplete)
             popupMenu2.MinFragmentLength = 1
@@ -469,7 +471,7 @@ Public Class CodeEditor : Inherits UserControl
             e.ChangedRange.ClearFoldingMarkers()
             e.ChangedRange.SetFoldingMarkers("{", "}")
             e.ChangedRange.ClearStyle()
-            If My.Application.Faster_Settings.Document_Syntax_Comments_IsUsed Then e.ChangedRange.SetStyle(CommentStyle, "#(.*?)[\n]", RegexOptions.Singleline)
+            If My.Application.Faster_Settings.Document_Syntax_Comments_IsUsed Then e.ChangedRange.SetStyle(CommentStyle, "#(.*?)([\n]|$)", RegexOptions.Singleline)
             If My.Application.Faster_Settings.Document_Syntax_Strings_IsUsed Then e.ChangedRange.SetStyle(StringStyle, """(.*?)""", RegexOptions.Singleline)
             If My.Application.Faster_Settings.Document_Syntax_Basic_IsUsed Then e.ChangedRange.SetStyle(FunctionStyle2, "[[]|[]]|[(]|[)]|[{]|[}]|[=]|[!]|[%]|[/]|[\]|[|]|[*]|[-]|[,]|[+]|[~]|[:]|[<]|[>]|[@]||[$]|[']|[?]", RegexOptions.Singleline)
             ' fnc is built only when Document_Syntax_IsUsed is set, and this handler only styles
@@ -644,9 +646,8 @@ Public Class CodeEditor : Inherits UserControl
                 End If
             End If
             If FileName <> "" Then
-                ' Encoding.ASCII replaces every character above code 127 with "?" in the saved
-                ' file.
-                myeditor.SaveToFile(FileName, System.Text.Encoding.ASCII)
+                ' UTF-8 without a byte-order mark keeps every character, and File.ReadAllText reads it back.
+                myeditor.SaveToFile(FileName, New System.Text.UTF8Encoding(False))
                 Dim parent As AvalonDock.DocumentContent = Me.Parent
                 ' Rewriting the title without "*" clears the unsaved mark set by the
                 ' TextChangedDelayed handlers.
@@ -669,7 +670,7 @@ Public Class CodeEditor : Inherits UserControl
             If saveFile.ShowDialog() = Forms.DialogResult.OK Then
                 FileName = saveFile.FileName
                 If FileName <> "" Then
-                    myeditor.SaveToFile(FileName, System.Text.Encoding.ASCII)
+                    myeditor.SaveToFile(FileName, New System.Text.UTF8Encoding(False))
                     Dim parent As AvalonDock.DocumentContent = Me.Parent
                     parent.Title = Path.GetFileNameWithoutExtension(FileName)
                 End If
